@@ -1,0 +1,255 @@
+Partial Class frmAdd
+    Inherits System.Windows.Forms.Form
+
+    'Form overrides dispose to clean up the component list.
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        If disposing Then
+            If Not (components Is Nothing) Then
+                components.Dispose()
+            End If
+        End If
+        MyBase.Dispose(disposing)
+    End Sub
+
+    'Required by the Windows Form Designer
+    Private components As System.ComponentModel.IContainer
+
+    Friend WithEvents GroupBox1 As System.Windows.Forms.GroupBox
+    Friend WithEvents radioCat As System.Windows.Forms.RadioButton
+    Friend WithEvents radSubCat As System.Windows.Forms.RadioButton
+    Friend WithEvents btnCancel As System.Windows.Forms.Button
+    Friend WithEvents btnAdd As System.Windows.Forms.Button
+    Friend WithEvents GroupBox2 As System.Windows.Forms.GroupBox
+    Friend WithEvents GroupBox3 As System.Windows.Forms.GroupBox
+    Friend WithEvents Label1 As System.Windows.Forms.Label
+    Friend WithEvents txtName As System.Windows.Forms.TextBox
+    Friend WithEvents Label2 As System.Windows.Forms.Label
+    Friend WithEvents txtDir As System.Windows.Forms.TextBox
+    Friend WithEvents Label3 As System.Windows.Forms.Label
+    Friend WithEvents chkDelete As System.Windows.Forms.CheckBox
+    Friend WithEvents Label4 As System.Windows.Forms.Label
+    Friend WithEvents txtSubCatAdd As System.Windows.Forms.TextBox
+    Friend WithEvents Label5 As System.Windows.Forms.Label
+    Friend WithEvents cmbDependt As System.Windows.Forms.ComboBox
+    'NOTE: The following procedure is required by the Windows Form Designer
+    'It can be modified using the Windows Form Designer.  
+    'Do not modify it using the code editor.
+    <System.Diagnostics.DebuggerStepThrough()> _
+    Private Sub InitializeComponent()
+        Dim resources As System.Resources.ResourceManager = New System.Resources.ResourceManager(GetType(frmAdd))
+        Me.GroupBox1 = New System.Windows.Forms.GroupBox
+        Me.radSubCat = New System.Windows.Forms.RadioButton
+        Me.radioCat = New System.Windows.Forms.RadioButton
+        Me.btnCancel = New System.Windows.Forms.Button
+        Me.btnAdd = New System.Windows.Forms.Button
+        Me.GroupBox2 = New System.Windows.Forms.GroupBox
+        Me.chkDelete = New System.Windows.Forms.CheckBox
+        Me.Label3 = New System.Windows.Forms.Label
+        Me.txtDir = New System.Windows.Forms.TextBox
+        Me.Label2 = New System.Windows.Forms.Label
+        Me.txtName = New System.Windows.Forms.TextBox
+        Me.Label1 = New System.Windows.Forms.Label
+        Me.GroupBox3 = New System.Windows.Forms.GroupBox
+        Me.cmbDependt = New System.Windows.Forms.ComboBox
+        Me.Label5 = New System.Windows.Forms.Label
+        Me.txtSubCatAdd = New System.Windows.Forms.TextBox
+        Me.Label4 = New System.Windows.Forms.Label
+        Me.GroupBox1.SuspendLayout()
+        Me.GroupBox2.SuspendLayout()
+        Me.GroupBox3.SuspendLayout()
+        Me.SuspendLayout()
+        '
+        'GroupBox1
+        '
+        Me.GroupBox1.Controls.Add(Me.radSubCat)
+        Me.GroupBox1.Controls.Add(Me.radioCat)
+        Me.GroupBox1.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.GroupBox1.Location = New System.Drawing.Point(0, 0)
+        Me.GroupBox1.Name = "GroupBox1"
+        Me.GroupBox1.Size = New System.Drawing.Size(280, 48)
+        Me.GroupBox1.TabIndex = 0
+        Me.GroupBox1.TabStop = False
+        Me.GroupBox1.Text = "Catagorey Type To Add:"
+        '
+        'radSubCat
+        '
+        Me.radSubCat.Location = New System.Drawing.Point(128, 16)
+        Me.radSubCat.Name = "radSubCat"
+        Me.radSubCat.Size = New System.Drawing.Size(144, 24)
+        Me.radSubCat.TabIndex = 1
+        Me.radSubCat.Text = "New Sub-Catagorey"
+        '
+        'radioCat
+        '
+        Me.radioCat.Checked = True
+        Me.radioCat.Location = New System.Drawing.Point(8, 16)
+        Me.radioCat.Name = "radioCat"
+        Me.radioCat.Size = New System.Drawing.Size(128, 24)
+        Me.radioCat.TabIndex = 0
+        Me.radioCat.TabStop = True
+        Me.radioCat.Text = "New Catagorey"
+        '
+        'btnCancel
+        '
+        Me.btnCancel.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.btnCancel.Location = New System.Drawing.Point(280, 8)
+        Me.btnCancel.Name = "btnCancel"
+        Me.btnCancel.Size = New System.Drawing.Size(96, 40)
+        Me.btnCancel.TabIndex = 1
+        Me.btnCancel.Text = "&Cancel"
+        '
+        'btnAdd
+        '
+        Me.btnAdd.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.75!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.btnAdd.Location = New System.Drawing.Point(376, 8)
+        Me.btnAdd.Name = "btnAdd"
+        Me.btnAdd.Size = New System.Drawing.Size(80, 40)
+        Me.btnAdd.TabIndex = 2
+        Me.btnAdd.Text = "&Add"
+        '
+        'GroupBox2
+        '
+        Me.GroupBox2.Controls.Add(Me.chkDelete)
+        Me.GroupBox2.Controls.Add(Me.Label3)
+        Me.GroupBox2.Controls.Add(Me.txtDir)
+        Me.GroupBox2.Controls.Add(Me.Label2)
+        Me.GroupBox2.Controls.Add(Me.txtName)
+        Me.GroupBox2.Controls.Add(Me.Label1)
+        Me.GroupBox2.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.GroupBox2.Location = New System.Drawing.Point(0, 48)
+        Me.GroupBox2.Name = "GroupBox2"
+        Me.GroupBox2.Size = New System.Drawing.Size(280, 176)
+        Me.GroupBox2.TabIndex = 3
+        Me.GroupBox2.TabStop = False
+        Me.GroupBox2.Text = "Catagorey Information"
+        '
+        'chkDelete
+        '
+        Me.chkDelete.Checked = True
+        Me.chkDelete.CheckState = System.Windows.Forms.CheckState.Checked
+        Me.chkDelete.Location = New System.Drawing.Point(8, 152)
+        Me.chkDelete.Name = "chkDelete"
+        Me.chkDelete.Size = New System.Drawing.Size(264, 16)
+        Me.chkDelete.TabIndex = 5
+        Me.chkDelete.Text = "Is this Catagorey/Sub-Catagorey Deletable?"
+        '
+        'Label3
+        '
+        Me.Label3.Location = New System.Drawing.Point(8, 96)
+        Me.Label3.Name = "Label3"
+        Me.Label3.Size = New System.Drawing.Size(264, 56)
+        Me.Label3.TabIndex = 4
+        Me.Label3.Text = "(Above Make sure if this is a new catagorey to have a backslash before and after " & _
+            "the directory name IE: \DIR\ if its a sub-catagorey just have 1 backslash after the" & _
+            " directory name ie: DIR\ "
+        '
+        'txtDir
+        '
+        Me.txtDir.Location = New System.Drawing.Point(8, 72)
+        Me.txtDir.MaxLength = 250
+        Me.txtDir.Name = "txtDir"
+        Me.txtDir.Size = New System.Drawing.Size(264, 20)
+        Me.txtDir.TabIndex = 3
+        Me.txtDir.Text = ""
+        '
+        'Label2
+        '
+        Me.Label2.Location = New System.Drawing.Point(8, 56)
+        Me.Label2.Name = "Label2"
+        Me.Label2.Size = New System.Drawing.Size(120, 16)
+        Me.Label2.TabIndex = 2
+        Me.Label2.Text = "Catagorey Directory:"
+        '
+        'txtName
+        '
+        Me.txtName.Location = New System.Drawing.Point(8, 32)
+        Me.txtName.MaxLength = 250
+        Me.txtName.Name = "txtName"
+        Me.txtName.Size = New System.Drawing.Size(264, 20)
+        Me.txtName.TabIndex = 1
+        Me.txtName.Text = ""
+        '
+        'Label1
+        '
+        Me.Label1.Location = New System.Drawing.Point(8, 16)
+        Me.Label1.Name = "Label1"
+        Me.Label1.Size = New System.Drawing.Size(104, 16)
+        Me.Label1.TabIndex = 0
+        Me.Label1.Text = "Catagorey Name:"
+        '
+        'GroupBox3
+        '
+        Me.GroupBox3.Controls.Add(Me.cmbDependt)
+        Me.GroupBox3.Controls.Add(Me.Label5)
+        Me.GroupBox3.Controls.Add(Me.txtSubCatAdd)
+        Me.GroupBox3.Controls.Add(Me.Label4)
+        Me.GroupBox3.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.GroupBox3.Location = New System.Drawing.Point(280, 48)
+        Me.GroupBox3.Name = "GroupBox3"
+        Me.GroupBox3.Size = New System.Drawing.Size(176, 176)
+        Me.GroupBox3.TabIndex = 4
+        Me.GroupBox3.TabStop = False
+        Me.GroupBox3.Text = "Sub-Catagorey Info:"
+        '
+        'cmbDependt
+        '
+        Me.cmbDependt.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
+        Me.cmbDependt.Items.AddRange(New Object() {"None"})
+        Me.cmbDependt.Location = New System.Drawing.Point(8, 144)
+        Me.cmbDependt.Name = "cmbDependt"
+        Me.cmbDependt.Size = New System.Drawing.Size(160, 21)
+        Me.cmbDependt.TabIndex = 3
+        '
+        'Label5
+        '
+        Me.Label5.Location = New System.Drawing.Point(8, 80)
+        Me.Label5.Name = "Label5"
+        Me.Label5.Size = New System.Drawing.Size(160, 64)
+        Me.Label5.TabIndex = 2
+        Me.Label5.Text = "Select from the mod list bellow if you wish this sub-catagorey to have a depende" & _
+            "nt otherwise leave it as NONE."
+        '
+        'txtSubCatAdd
+        '
+        Me.txtSubCatAdd.Location = New System.Drawing.Point(8, 56)
+        Me.txtSubCatAdd.MaxLength = 250
+        Me.txtSubCatAdd.Name = "txtSubCatAdd"
+        Me.txtSubCatAdd.ReadOnly = True
+        Me.txtSubCatAdd.Size = New System.Drawing.Size(160, 20)
+        Me.txtSubCatAdd.TabIndex = 1
+        Me.txtSubCatAdd.Text = ""
+        '
+        'Label4
+        '
+        Me.Label4.Location = New System.Drawing.Point(8, 16)
+        Me.Label4.Name = "Label4"
+        Me.Label4.Size = New System.Drawing.Size(160, 40)
+        Me.Label4.TabIndex = 0
+        Me.Label4.Text = "Bellow is the Catagorey this new sub Catagorey will be added to:"
+        '
+        'frmAdd
+        '
+        Me.AutoScaleBaseSize = New System.Drawing.Size(5, 13)
+        Me.ClientSize = New System.Drawing.Size(458, 224)
+        Me.Controls.Add(Me.GroupBox3)
+        Me.Controls.Add(Me.GroupBox2)
+        Me.Controls.Add(Me.btnAdd)
+        Me.Controls.Add(Me.btnCancel)
+        Me.Controls.Add(Me.GroupBox1)
+        Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedDialog
+        Me.Icon = CType(resources.GetObject("$this.Icon"), System.Drawing.Icon)
+        Me.MaximizeBox = False
+        Me.MinimizeBox = False
+        Me.Name = "frmAdd"
+        Me.ShowInTaskbar = False
+        Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen
+        Me.Text = "SW: Empire At War Mod Manager - Add Catagory/Sub-Catagorey"
+        Me.TopMost = True
+        Me.GroupBox1.ResumeLayout(False)
+        Me.GroupBox2.ResumeLayout(False)
+        Me.GroupBox3.ResumeLayout(False)
+        Me.ResumeLayout(False)
+
+    End Sub
+
+End Class
