@@ -1,0 +1,19 @@
+' Jobs 1 and 2: the first start and the later ones.
+Public Class StartTests
+
+    <Fact>
+    Public Sub FirstStartCreatesConfigAndSecondStartReadsItBack()
+        Dim folder As String = NewWorkFolder()
+        Dim main As frmMain = StartProgram()
+        Assert.True(File.Exists(Path.Combine(folder, "eawmm.cfg")))
+        Assert.Equal({"Bluegate Studios", "Demo Mods", "Total Conversions", "Other", "Minor Mods", "Major Mods"}, main.tre_Catagories.Nodes.Cast(Of TreeNode)().Select(Function(n) n.Text).ToArray())
+        Assert.True(clsCore.RetailUseable)
+
+        clsCore.CataNames.Clear()
+        main = StartProgram()
+        Assert.Equal(6, main.tre_Catagories.Nodes.Count)
+        Assert.Contains("eawmm.cfg found! Information loaded!", main.txtLog.Text)
+        Assert.EndsWith("\GameData\sweaw.exe", clsCore.EAWPath)
+    End Sub
+
+End Class
