@@ -35,13 +35,12 @@ Partial Public Class clsCore
                         M.Add(F)
                     End If
                 Else
-                    If ModsinSubCata(ModsFileName.IndexOf(F)) = "N/A" Then
-                        If File.Exists(appDir + "\mods" + CataFolders(CataNames.IndexOf(ModsCata(ModsFileName.IndexOf(F)))) + CataFolders(CataNames.IndexOf(ModsinSubCata(ModsFileName.IndexOf(F)))) + F) Then
-                            System.Console.WriteLine(".mod still exists!")
-                            ModCheck2(F, CataFolders(CataNames.IndexOf(ModsCata(ModsFileName.IndexOf(F)))))
-                        Else
-                            M.Add(F)
-                        End If
+                    If File.Exists(appDir + "\mods" + CataFolders(CataNames.IndexOf(ModsCata(ModsFileName.IndexOf(F)))) + CataFolders(CataNames.IndexOf(ModsinSubCata(ModsFileName.IndexOf(F)))) + F) Then
+                        System.Console.WriteLine(".mod still exists!")
+                        ' ModCheck2 puts the category folder in front of the sub-category folder.
+                        ModCheck2(F, CataFolders(CataNames.IndexOf(ModsinSubCata(ModsFileName.IndexOf(F)))))
+                    Else
+                        M.Add(F)
                     End If
                 End If
 
@@ -65,6 +64,7 @@ Partial Public Class clsCore
             ModsCata.RemoveAt(RemoveThem)
             ModsinSubCata.RemoveAt(RemoveThem)
             ModsActiveOpt.RemoveAt(RemoveThem)
+            ModsEAWVer.RemoveAt(RemoveThem)
             ' TrimToSize only frees spare capacity and has no effect on the contents.
             ModsFileName.TrimToSize()
             ModsName.TrimToSize()

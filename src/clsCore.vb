@@ -457,8 +457,8 @@ Partial Public Class clsCore
                     Console.WriteLine(modfiles(mm))
                     ModsFileName.Add(modfiles(mm))
                     If modnot(mm) = True Then
-                        ModsCata.Add(CataNames(CataFolders.IndexOf(catatname)))
-                        ModsinSubCata.Add(CataIsSubCata(CataFolders.IndexOf(catatname)))
+                        ModsCata.Add(CataIsSubCata(CataFolders.IndexOf(catatname)))
+                        ModsinSubCata.Add(CataNames(CataFolders.IndexOf(catatname)))
                     Else
                         ModsCata.Add(CataNames(CataFolders.IndexOf(catatname)))
                         ModsinSubCata.Add("N/A")
