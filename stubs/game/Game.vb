@@ -4,7 +4,9 @@
 Module Game
 
     Sub Main()
-        Dim data As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Data")
+        ' Shell starts it by a path with backslashes, which Mono keeps in the exe's location.
+        Dim gameData As String = Path.GetDirectoryName(Reflection.Assembly.GetEntryAssembly().Location.Replace("\"c, Path.DirectorySeparatorChar))
+        Dim data As String = Path.Combine(gameData, "Data")
         Console.WriteLine("Stand-in game started. GameData\Data holds:")
         If Directory.Exists(data) Then
             For Each found As String In Directory.GetFiles(data, "*", SearchOption.AllDirectories)
