@@ -187,8 +187,8 @@ Public Class frmAdd
         'Check if the dependency is vaild
         Console.WriteLine("IS OK!:)")
         frmMain.FMain.UpdateLog("New Catagory/Sub-Catagory is vaild! Proceeding to create!")
-        ' CataName is the value given to LoadAdd, not the parent it resolved to.
-        frmMain.FMain.CreateNewCatagory(IsSubCata, txtName.Text, txtDir.Text, CataName, cmbDependt.Text, IsCataDeletable)
+        ' txtSubCatAdd holds the category LoadAdd resolved: a selected sub-category gives its parent.
+        frmMain.FMain.CreateNewCatagory(IsSubCata, txtName.Text, txtDir.Text, txtSubCatAdd.Text, cmbDependt.Text, IsCataDeletable)
         'Create the new catagory/sub-catagory
         Close()
     End Sub

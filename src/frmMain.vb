@@ -887,13 +887,15 @@ Public Class frmMain
 
                                     ModsontheMove = ModsName.IndexOf(tre_Catagories.Nodes(DeletingNodeNum).Nodes(DeletingNodeNum2).Nodes(CataNodeSearch2).Text)
 
-                                    ' The same index is removed from all five lists, so later
+                                    ' The same index is removed from every mod list, so later
                                     ' indices shift down together.
                                     ModsFileName.RemoveAt(ModsontheMove)
                                     ModsName.RemoveAt(ModsontheMove)
                                     ModsinSubCata.RemoveAt(ModsontheMove)
                                     ModsActive.RemoveAt(ModsontheMove)
                                     ModsCata.RemoveAt(ModsontheMove)
+                                    ModsActiveOpt.RemoveAt(ModsontheMove)
+                                    ModsEAWVer.RemoveAt(ModsontheMove)
                                     ModsActive.TrimToSize()
                                     ModsCata.TrimToSize()
                                     ModsFileName.TrimToSize()
@@ -917,6 +919,8 @@ Public Class frmMain
                                 ModsinSubCata.RemoveAt(ModsontheMove)
                                 ModsActive.RemoveAt(ModsontheMove)
                                 ModsCata.RemoveAt(ModsontheMove)
+                                ModsActiveOpt.RemoveAt(ModsontheMove)
+                                ModsEAWVer.RemoveAt(ModsontheMove)
                                 ModsActive.TrimToSize()
                                 ModsCata.TrimToSize()
                                 ModsFileName.TrimToSize()
@@ -1171,6 +1175,8 @@ Public Class frmMain
                             ModsinSubCata.RemoveAt(ModsontheMove)
                             ModsActive.RemoveAt(ModsontheMove)
                             ModsCata.RemoveAt(ModsontheMove)
+                            ModsActiveOpt.RemoveAt(ModsontheMove)
+                            ModsEAWVer.RemoveAt(ModsontheMove)
                             ModsActive.TrimToSize()
                             ModsCata.TrimToSize()
                             ModsFileName.TrimToSize()
@@ -1500,6 +1506,12 @@ Public Class frmMain
             Loop
 
             tre_Catagories.Nodes(CataNodeParrentNum).Text = CatName
+            ' Mods and sub-categories name their category, so they follow the new name.
+            For Each NameList As ArrayList In New ArrayList() {ModsCata, CataIsSubCata}
+                For NameNum As Integer = 0 To NameList.Count - 1
+                    If NameList(NameNum) = SelectedCat Then NameList(NameNum) = CatName
+                Next
+            Next
             ' The folder is renamed on disk before the list gets the new name, because the old
             ' path is built from CataFolders. Rename is the Visual Basic function, which also
             ' renames directories.
@@ -1542,6 +1554,9 @@ Public Class frmMain
             Loop
 
             tre_Catagories.Nodes(CataNodeNum).Nodes(CataNodeParrentNum).Text = CatName
+            For NameNum As Integer = 0 To ModsinSubCata.Count - 1
+                If ModsinSubCata(NameNum) = SelectedCat Then ModsinSubCata(NameNum) = CatName
+            Next
 
             ' NewCatNum now holds the parent's CataNames index, which builds the parent part of
             ' both paths.

@@ -71,24 +71,36 @@ Public Module Harness
         Next
     End Sub
 
-    ' Runs an action that opens a modal window and hands that window to answer once it shows.
-    Public Function WithModal(ByVal answer As Action(Of Form), ByVal run As Action) As Boolean
-        Dim seen As Boolean = False
+    Private ReadOnly Answering As New List(Of Form)
+
+    ' Runs an action that opens modal windows and hands each, as it shows, to the next answer;
+    ' a window still open after its answer is closed. Gives how many windows were answered.
+    Public Function WithModal(ByVal run As Action, ParamArray answers() As Action(Of Form)) As Integer
+        Dim used As Integer = 0
         Dim timer As New Timer With {.Interval = 50}
         AddHandler timer.Tick, Sub()
-                                   For Each open As Form In Application.OpenForms
-                                       If open.Modal AndAlso open.Visible AndAlso Not seen Then
-                                           seen = True
-                                           timer.Stop()
-                                           answer(open)
-                                           Exit For
-                                       End If
-                                   Next
+                                   Dim open As Form = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.Modal AndAlso f.Visible AndAlso Not Answering.Contains(f))
+                                   If open Is Nothing OrElse used = answers.Length Then Return
+                                   used += 1
+                                   Answering.Add(open)
+                                   Try
+                                       answers(used - 1)(open)
+                                   Finally
+                                       Answering.Remove(open)
+                                       If open.Visible Then open.Close()
+                                   End Try
                                End Sub
         timer.Start()
         run()
         timer.Stop()
-        Return seen
+        Return used
+    End Function
+
+    ' The text of the error window that the action shows, closed again.
+    Public Function ErrorShown(ByVal run As Action) As String
+        Dim shown As String = "no error window"
+        WithModal(run, Sub(window) shown = AllText(window))
+        Return shown
     End Function
 
     ' Clicks the button whose text, less its access key, is given.

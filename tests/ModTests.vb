@@ -78,20 +78,22 @@ Public Class ModTests
         WriteMod(folder & "/mods", "b.mod", "B", {"Data/XML/b.xml"})
         Dim main As frmMain = StartProgram()
         main.tre_Catagories.SelectedNode = Node(main.tre_Catagories.Nodes, "A")
-        Assert.True(WithModal(Sub(picker)
+        Assert.Equal(1, WithModal(Sub() main.CMI_Active.PerformClick(),
+                                Sub(picker)
                                   Assert.Equal({"Easy", "Hard"}, CType(picker, frmModOpts).cmbModOptions.Items.Cast(Of String)().ToArray())
                                   CType(picker, frmModOpts).cmbModOptions.SelectedIndex = 1
                                   Click(picker, "Continue")
-                              End Sub, Sub() main.CMI_Active.PerformClick()))
+                              End Sub))
         Assert.Equal("A", GameData(folder, "XML/hard.xml"))
         Assert.False(File.Exists(Path.Combine(folder, "retail/GameData/Data/XML/easy.xml")))
         Assert.Equal(1, CInt(clsCore.ModsActiveOpt(clsCore.ModsName.IndexOf("A"))))
 
         main.tre_Catagories.SelectedNode = Node(main.tre_Catagories.Nodes, "B")
-        Assert.True(WithModal(Sub(question)
+        Assert.Equal(1, WithModal(Sub() main.btnActivate.PerformClick(),
+                                Sub(question)
                                   Assert.Contains("Mod Activation Confirmation", question.Text)
                                   Click(question, "No")
-                              End Sub, Sub() main.btnActivate.PerformClick()))
+                              End Sub))
         Assert.False(File.Exists(Path.Combine(folder, "retail/GameData/Data/XML/b.xml")))
         Assert.False(clsCore.ModsActive(clsCore.ModsName.IndexOf("B")))
 
@@ -124,11 +126,7 @@ Public Class ModTests
         WriteMod(folder & "/mods", "a.mod", "A", {})
         Dim main As frmMain = StartProgram()
         main.tre_Catagories.SelectedNode = Node(main.tre_Catagories.Nodes, "A")
-        Dim shown As String = ""
-        Assert.True(WithModal(Sub(window)
-                                  shown = AllText(window)
-                                  Click(window, "OK")
-                              End Sub, Sub() main.btnActivate.PerformClick()))
+        Dim shown As String = ErrorShown(Sub() main.btnActivate.PerformClick())
         Assert.Contains("Path Does Not Exist", shown)
         Assert.Contains("Error Code: 16", shown)
     End Sub
