@@ -1,15 +1,6 @@
 ' Jobs 6 to 9: adding, editing, deleting and moving categories, sub-categories and mods.
 Public Class CategoryTests
 
-    Private Shared Function Node(ByVal nodes As TreeNodeCollection, ByVal ParamArray path() As String) As TreeNode
-        Dim found As TreeNode = Nothing
-        For Each part As String In path
-            found = nodes.Cast(Of TreeNode)().Single(Function(n) n.Text = part)
-            nodes = found.Nodes
-        Next
-        Return found
-    End Function
-
     Private Shared Function Names(ByVal nodes As TreeNodeCollection) As String()
         Return nodes.Cast(Of TreeNode)().Select(Function(n) n.Text).ToArray()
     End Function

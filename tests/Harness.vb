@@ -47,6 +47,16 @@ Public Module Harness
         End Using
     End Sub
 
+    ' The node at the end of a path of node texts.
+    Public Function Node(ByVal nodes As TreeNodeCollection, ByVal ParamArray path() As String) As TreeNode
+        Dim found As TreeNode = Nothing
+        For Each part As String In path
+            found = nodes.Cast(Of TreeNode)().Single(Function(n) n.Text = part)
+            nodes = found.Nodes
+        Next
+        Return found
+    End Function
+
     Public Function StartProgram() As frmMain
         Dim main As New frmMain
         main.Show()

@@ -1,10 +1,6 @@
 ' Jobs 2 to 5: loading, selecting, activating and deactivating mods.
 Public Class ModTests
 
-    Private Shared Function Node(ByVal nodes As TreeNodeCollection, ByVal text As String) As TreeNode
-        Return nodes.Cast(Of TreeNode)().Single(Function(n) n.Text = text)
-    End Function
-
     <Fact>
     Public Sub StartLoadsModsFromRootCategoryAndSubCategory()
         Dim folder As String = NewWorkFolder()
