@@ -16,7 +16,7 @@ Public Class ModTests
         main = StartProgram()
         Assert.Equal(3, Node(main.tre_Catagories.Nodes, "Root Mod").ImageIndex)
         Assert.Empty(Node(main.tre_Catagories.Nodes, "Major Mods").Nodes.Cast(Of TreeNode)().Where(Function(n) n.Text = "Cat Mod"))
-        Assert.Equal(3, Node(Node(Node(main.tre_Catagories.Nodes, "Major Mods").Nodes, "Sub").Nodes, "Sub Mod").ImageIndex)
+        Assert.Equal(3, Node(main.tre_Catagories.Nodes, "Major Mods", "Sub", "Sub Mod").ImageIndex)
         Assert.DoesNotContain("cat.mod", clsCore.ModsFileName.Cast(Of String)())
         Assert.DoesNotContain("Old Mod", main.tre_Catagories.Nodes.Cast(Of TreeNode)().Select(Function(n) n.Text))
     End Sub
@@ -30,7 +30,7 @@ Public Class ModTests
         Dim folder As String = NewWorkFolder()
         WriteMod(folder & "/mods/OTHER_CAT", "a.mod", "A", {})
         Dim main As frmMain = StartProgram()
-        main.tre_Catagories.SelectedNode = Node(Node(main.tre_Catagories.Nodes, "Other").Nodes, "A")
+        main.tre_Catagories.SelectedNode = Node(main.tre_Catagories.Nodes, "Other", "A")
         Assert.Equal({"A info", "A author", "http://example.org/A", "none"}, {main.txtInfo.Text, main.txtAuthors.Text, main.btnURL.Text, main.btnForum.Text})
         Assert.True(main.btnActivate.Enabled And main.CMI_Active.Enabled And main.CMI_Move.Enabled And Not main.CMI_Del.Enabled)
 
@@ -109,7 +109,7 @@ Public Class ModTests
         main.SaveonQuit()
 
         main = StartProgram()
-        main.tre_Catagories.SelectedNode = Node(Node(Node(main.tre_Catagories.Nodes, "Major Mods").Nodes, "Sub").Nodes, "Child")
+        main.tre_Catagories.SelectedNode = Node(main.tre_Catagories.Nodes, "Major Mods", "Sub", "Child")
         main.btnActivate.PerformClick()
         Assert.Equal("Base", GameData(folder, "XML/base.xml"))
         Assert.Equal("Child", GameData(folder, "XML/child.xml"))

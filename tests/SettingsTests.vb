@@ -84,7 +84,7 @@ Public Class SettingsTests
                                       Click(window, "OK")
                                   End Sub))
         Assert.Contains("Version BETA 1.0", about)
-        main.tre_Catagories.SelectedNode = main.tre_Catagories.Nodes.Cast(Of TreeNode)().Single(Function(n) n.Text = "A")
+        main.tre_Catagories.SelectedNode = Node(main.tre_Catagories.Nodes, "A")
         Assert.Equal(0, WithModal(Sub() main.btnForum.PerformClick(), Sub(window) window.Close()))
     End Sub
 
