@@ -1,8 +1,8 @@
 #!/usr/bin/env bash
 # Starts the mod manager the way its users run it, with the stand-ins from stubs/: builds it,
 # lays out a stand-in game install for each key asked for ("retail", "demo"; both when none is
-# named) with the registry value that points at it, puts the stand-in xdg-open on PATH and runs
-# the exe with Mono from the folder that holds mods\.
+# named) with the registry value that points at it, points fontconfig at the stand-in font file and
+# runs the exe with Mono from the folder that holds mods\.
 set -e
 top=$(cd "$(dirname "$0")/.." && pwd)
 app=$top/src/bin/Debug/net48
@@ -22,4 +22,4 @@ for kind in ${@:-retail demo}; do
     "$game\\GameData\\sweaw.exe" > "$key/1.0/values.xml"
 done
 cd "$app"
-PATH=$top/stubs/bin:$PATH MONO_IOMAP=all MONO_REGISTRY_PATH=$reg exec mono EmpireAtWarMods.exe
+FONTCONFIG_FILE=$top/stubs/fonts/fonts.conf MONO_IOMAP=all MONO_REGISTRY_PATH=$reg exec mono EmpireAtWarMods.exe
