@@ -1,12 +1,9 @@
 ' Jobs 6 to 9: adding, editing, deleting and moving categories, sub-categories and mods.
 Public Class CategoryTests
 
-    Private Shared Function Names(ByVal nodes As TreeNodeCollection) As String()
-        Return nodes.Cast(Of TreeNode)().Select(Function(n) n.Text).ToArray()
-    End Function
-
-    ' Insert on the selected node, filled in and confirmed in frmAdd.
-    Private Shared Sub Insert(ByVal main As frmMain, ByVal selected As TreeNode, ByVal isSub As Boolean, ByVal name As String, ByVal dir As String, Optional ByVal dependency As String = "None")
+    ' Insert on the selected node, filled in and confirmed in frmAdd; gives the error window's text.
+    Private Shared Function Insert(ByVal main As frmMain, ByVal selected As TreeNode, ByVal isSub As Boolean, ByVal name As String, ByVal dir As String, Optional ByVal dependency As String = "None") As String
+        Dim shown As String = "no error window"
         main.tre_Catagories.SelectedNode = selected
         Assert.Equal(1, WithModal(Sub() main.CMI_Add.PerformClick(),
                                 Sub(window)
@@ -16,9 +13,11 @@ Public Class CategoryTests
                                   add.txtName.Text = name
                                   add.txtDir.Text = dir
                                   add.cmbDependt.SelectedItem = dependency
-                                  add.btnAdd.PerformClick()
+                                  shown = ErrorShown(Sub() add.btnAdd.PerformClick())
+                                  If add.Visible Then add.Close()
                               End Sub))
-    End Sub
+        Return shown
+    End Function
 
     <Fact>
     Public Sub InsertAddsACategoryAndASubCategoryThatTakesItsDependency()
@@ -53,21 +52,8 @@ Public Class CategoryTests
         Dim main As frmMain = StartProgram()
         Dim cases(,) As Object = {{False, "Other", "\X\", 2}, {False, "", "\X\", 8}, {False, "X", "\OTHER_CAT\", 3}, {False, "X", "", 9},
                                   {True, "X", "\X\", 4}, {True, "X", "X", 5}, {False, "X", "X\", 6}}
-        main.tre_Catagories.SelectedNode = Node(main.tre_Catagories.Nodes, "Other")
-        For i As Integer = 0 To cases.GetLength(0) - 1
-            Dim row As Integer = i
-            Dim shown As String = ""
-            WithModal(Sub() main.CMI_Add.PerformClick(),
-                        Sub(window)
-                          Dim add As frmAdd = CType(window, frmAdd)
-                          add.radSubCat.Checked = cases(row, 0)
-                          add.radioCat.Checked = Not cases(row, 0)
-                          add.txtName.Text = cases(row, 1)
-                          add.txtDir.Text = cases(row, 2)
-                          shown = ErrorShown(Sub() add.btnAdd.PerformClick())
-                          add.Close()
-                      End Sub)
-            Assert.Contains("Error Code: " & cases(row, 3), shown)
+        For row As Integer = 0 To cases.GetLength(0) - 1
+            Assert.Contains("Error Code: " & cases(row, 3), Insert(main, Node(main.tre_Catagories.Nodes, "Other"), cases(row, 0), cases(row, 1), cases(row, 2)))
         Next
         Assert.Equal(6, clsCore.CataNames.Count)
         Assert.Equal(6, Directory.GetDirectories(folder & "/mods").Length)

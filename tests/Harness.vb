@@ -57,6 +57,10 @@ Public Module Harness
         Return found
     End Function
 
+    Public Function Names(ByVal nodes As TreeNodeCollection) As String()
+        Return nodes.Cast(Of TreeNode)().Select(Function(n) n.Text).ToArray()
+    End Function
+
     Public Function StartProgram() As frmMain
         Dim main As New frmMain
         main.Show()

@@ -15,10 +15,10 @@ Public Class ModTests
 
         main = StartProgram()
         Assert.Equal(3, Node(main.tre_Catagories.Nodes, "Root Mod").ImageIndex)
-        Assert.Empty(Node(main.tre_Catagories.Nodes, "Major Mods").Nodes.Cast(Of TreeNode)().Where(Function(n) n.Text = "Cat Mod"))
+        Assert.DoesNotContain("Cat Mod", Names(Node(main.tre_Catagories.Nodes, "Major Mods").Nodes))
         Assert.Equal(3, Node(main.tre_Catagories.Nodes, "Major Mods", "Sub", "Sub Mod").ImageIndex)
         Assert.DoesNotContain("cat.mod", clsCore.ModsFileName.Cast(Of String)())
-        Assert.DoesNotContain("Old Mod", main.tre_Catagories.Nodes.Cast(Of TreeNode)().Select(Function(n) n.Text))
+        Assert.DoesNotContain("Old Mod", Names(main.tre_Catagories.Nodes))
     End Sub
 
     Private Shared Function GameData(ByVal folder As String, ByVal dataFile As String) As String

@@ -6,7 +6,7 @@ Public Class StartTests
         Dim folder As String = NewWorkFolder()
         Dim main As frmMain = StartProgram()
         Assert.True(File.Exists(Path.Combine(folder, "eawmm.cfg")))
-        Assert.Equal({"Bluegate Studios", "Demo Mods", "Total Conversions", "Other", "Minor Mods", "Major Mods"}, main.tre_Catagories.Nodes.Cast(Of TreeNode)().Select(Function(n) n.Text).ToArray())
+        Assert.Equal({"Bluegate Studios", "Demo Mods", "Total Conversions", "Other", "Minor Mods", "Major Mods"}, Names(main.tre_Catagories.Nodes))
         Assert.True(clsCore.RetailUseable)
 
         clsCore.CataNames.Clear()
