@@ -185,13 +185,13 @@ modstart:
                 End If
             Loop
 
-            ' Every file name is checked against every mapped target folder. An existing .eawmm is
-            ' never replaced, so the first saved original survives repeated activations.
+            ' Each folder's own files are checked against its mapped target folder. An existing .eawmm
+            ' is never replaced, so the first saved original survives repeated activations.
             If OtherModsActive = False Then
                 frmMain.FMain.UpdateLog("Proceeding with Backup Operation....")
                 Dim modsaaa As IEnumerator = Modfolders.GetEnumerator()
                 Do While modsaaa.MoveNext()
-                    Dim modsbbb As IEnumerator = Modcontents.GetEnumerator()
+                    Dim modsbbb As IEnumerator = Directory.GetFiles(modsaaa.Current & "\").GetEnumerator()
 
                     Dim modcyyy As String = modsaaa.Current
                     Do While modsbbb.MoveNext()
@@ -300,13 +300,14 @@ modstart:
                             Dim mods1ao As IEnumerator = Modfolders.GetEnumerator()
 
                             Do While mods1ao.MoveNext()
-                                Dim mods2ao As IEnumerator = Modcontents.GetEnumerator()
+                                Dim mods2ao As IEnumerator = Directory.GetFiles(mods1ao.Current & "\").GetEnumerator()
 
                                 Dim modcyyyo As String = mods1ao.Current
 
                                 Do While mods2ao.MoveNext()
                                     Console.WriteLine(EAWFullPath & modcyyyo.Substring(modcyyyo.LastIndexOf("Data")) & "\")
-                                    If File.Exists(EAWFullPath & modcyyyo.Substring(modcyyyo.LastIndexOf("Data")) & "\" & Path.GetFileName(mods2ao.Current)) = True Then
+                                    ' A file that the mod's base Data has just copied there is not an original.
+                                    If File.Exists(EAWFullPath & modcyyyo.Substring(modcyyyo.LastIndexOf("Data")) & "\" & Path.GetFileName(mods2ao.Current)) = True And File.Exists(CurrModPath & modcyyyo.Substring(modcyyyo.LastIndexOf("Data")) & "\" & Path.GetFileName(mods2ao.Current)) = False Then
                                         Console.WriteLine("File Exists!")
                                         If File.Exists(EAWFullPath & modcyyyo.Substring(modcyyyo.LastIndexOf("Data")) & "\" & Path.GetFileName(mods2ao.Current) & ".eawmm") = True Then
                                             Console.WriteLine("Backup Exists, no need for another!!")
@@ -448,7 +449,7 @@ NoDirect:
                             Dim mods1ao As IEnumerator = Modfolders.GetEnumerator()
 
                             Do While mods1ao.MoveNext()
-                                Dim mods2ao As IEnumerator = Modcontents.GetEnumerator()
+                                Dim mods2ao As IEnumerator = Directory.GetFiles(mods1ao.Current & "\").GetEnumerator()
 
                                 Dim modcyyyo As String = mods1ao.Current
 

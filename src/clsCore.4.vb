@@ -65,8 +65,15 @@ Partial Public Class clsCore
                 ' last line inside chunc therefore has no trailing CRLF, which is why later
                 ' lookups fall back to searching for "}".
                 cut = cut - 2
-                ' The substring needs cut to be at least header. The closing tag must therefore
-                ' start at least two characters after the first option line begins.
+                ' A missing or too early closing tag, or a first line without its CRLF, rejects the
+                ' section like the other parse failures.
+                If cut < header OrElse Not temp.Substring(header, cut - header).Contains(vbCrLf) Then
+                    frmMain.FMain.UpdateLog("Mod Options information parasing failed! Mod Options skipped/ignored!")
+                    ModHasOpts = False
+                    er.Close()
+                    efs.Close()
+                    Exit Sub
+                End If
                 chunc = temp.Substring(header, cut - header)
                 Console.WriteLine(chunc)
                 ' The first option line must end with a CRLF inside the section. Every +2 step in
@@ -890,6 +897,13 @@ Partial Public Class clsCore
                 ' Stepping back two characters drops the CRLF in front of "[/OPTIONS]", so the
                 ' last line in chunc has no trailing CRLF.
                 cut = cut - 2
+                If cut < header OrElse Not temp.Substring(header, cut - header).Contains(vbCrLf) Then
+                    frmMain.FMain.UpdateLog("Mod Options information parasing failed! Mod Options skipped/ignored!")
+                    ModHasOpts = False
+                    er.Close()
+                    efs.Close()
+                    Exit Sub
+                End If
                 chunc = temp.Substring(header, cut - header)
                 Console.WriteLine(chunc)
                 Dim Line As String = chunc.Substring(0, chunc.IndexOf(vbCrLf))

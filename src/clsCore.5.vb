@@ -120,12 +120,11 @@ Partial Public Class clsCore
                 While com.MoveNext
                     System.Console.WriteLine(com.Current)
                 End While
-                ' Every folder is paired with every collected file name. A game file is deleted
-                ' from any mapped folder that holds a file of that name, not only from the folder
-                ' it came from.
+                ' Every folder is paired with its own files, so a game file is deleted only from
+                ' the mapped folder that the mod's file of that name came from.
                 res = Modfolders.GetEnumerator
                 While res.MoveNext
-                    contents = Modcontents.GetEnumerator
+                    contents = System.IO.Directory.GetFiles(res.Current + "\").GetEnumerator
                     maveC = res.Current
                     While contents.MoveNext
                         ' The game folder is taken from the last "Data" in the mod path onward.
@@ -150,7 +149,7 @@ Partial Public Class clsCore
                 If OtherModsActive = False Then
                     res = Modfolders.GetEnumerator
                     While res.MoveNext
-                        files = Modcontents.GetEnumerator
+                        files = System.IO.Directory.GetFiles(res.Current + "\").GetEnumerator
                         maveF = res.Current
                         While files.MoveNext
                             System.Console.WriteLine(EAWFullPath & maveF.Substring(maveF.LastIndexOf("Data")) & "\")
@@ -207,7 +206,7 @@ Partial Public Class clsCore
                             End While
                             res = Modfolders.GetEnumerator
                             While res.MoveNext
-                                contents = Modcontents.GetEnumerator
+                                contents = System.IO.Directory.GetFiles(res.Current + "\").GetEnumerator
                                 maveC = res.Current
                                 While contents.MoveNext
                                     System.Console.WriteLine(EAWFullPath & maveC.Substring(maveC.LastIndexOf("Data")) & "\")
@@ -224,7 +223,7 @@ Partial Public Class clsCore
                             If OtherModsActive = False Then
                                 res = Modfolders.GetEnumerator
                                 While res.MoveNext
-                                    restor = Modcontents.GetEnumerator
+                                    restor = System.IO.Directory.GetFiles(res.Current + "\").GetEnumerator
                                     maveF = res.Current
                                     While restor.MoveNext
                                         System.Console.WriteLine(EAWFullPath & maveF.Substring(maveF.LastIndexOf("Data")) & "\")
@@ -318,7 +317,7 @@ Partial Public Class clsCore
                             End While
                             res = Modfolders.GetEnumerator
                             While res.MoveNext
-                                contents = Modcontents.GetEnumerator
+                                contents = System.IO.Directory.GetFiles(res.Current + "\").GetEnumerator
                                 maveC = res.Current
                                 While contents.MoveNext
                                     System.Console.WriteLine(EAWFullPath & maveC.Substring(maveC.LastIndexOf("Data")) & "\")
@@ -335,7 +334,7 @@ Partial Public Class clsCore
                             If OtherModsActive = False Then
                                 res = Modfolders.GetEnumerator
                                 While res.MoveNext
-                                    restor = Modcontents.GetEnumerator
+                                    restor = System.IO.Directory.GetFiles(res.Current + "\").GetEnumerator
                                     maveF = res.Current
                                     While restor.MoveNext
                                         System.Console.WriteLine(EAWFullPath & maveF.Substring(maveF.LastIndexOf("Data")) & "\")

@@ -16,11 +16,11 @@ Partial Public Class clsCore
         '=========================================================
         frmMain.FMain.UpdateLog(ModsName.Item(ModNumb) & " - Is Sub-Dependent! Attempting to Activate...")
         Dim ModIndex As Double = ModNumb
-        ' The definition file is always read from the category folder plus the sub-category
-        ' folder, so both ModsCata and ModsinSubCata must name entries in CataNames here. Nothing
-        ' is inserted between the parts, so each CataFolders entry has to carry its own
-        ' backslashes.
-        Dim SubDependFS As FileStream = New FileStream(appDir & "\mods" & CataFolders(CataNames.IndexOf(ModsCata.Item(ModIndex))) & CataFolders(CataNames.IndexOf(ModsinSubCata.Item(ModIndex))) & ModsFileName.Item(ModIndex), FileMode.Open, FileAccess.Read)
+        ' The definition file is read from the mods folder, or from the category folder plus the
+        ' sub-category folder where ModsCata and ModsinSubCata are not "N/A", as ModPath is built
+        ' below. Nothing is inserted between the parts, so each CataFolders entry has to carry its
+        ' own backslashes.
+        Dim SubDependFS As FileStream = New FileStream(appDir & "\mods" & If(ModsCata.Item(ModIndex) = "N/A", "\", CataFolders(CataNames.IndexOf(ModsCata.Item(ModIndex))) & If(ModsinSubCata.Item(ModIndex) = "N/A", "", CataFolders(CataNames.IndexOf(ModsinSubCata.Item(ModIndex))))) & ModsFileName.Item(ModIndex), FileMode.Open, FileAccess.Read)
         Dim SubDependSR As StreamReader = New StreamReader(SubDependFS)
         SubDependSR.BaseStream.Seek(0, SeekOrigin.Begin)
         Dim fontcont As String = SubDependSR.ReadToEnd
@@ -177,10 +177,10 @@ Partial Public Class clsCore
                 If OtherModsActive = False Then
                     frmMain.FMain.UpdateLog("Proceeding with Backup Operation....")
                     mfoldera = Modfolders.GetEnumerator
-                    ' Each mod file name is checked against each mapped game folder. An existing
-                    ' game file is moved aside to name.eawmm.
+                    ' Each folder's own files are checked against its mapped game folder. An
+                    ' existing game file is moved aside to name.eawmm.
                     While mfoldera.MoveNext
-                        Dim MContentsCurrentSec As System.Collections.IEnumerator = Modcontents.GetEnumerator
+                        Dim MContentsCurrentSec As System.Collections.IEnumerator = Directory.GetFiles(mfoldera.Current & "\").GetEnumerator
                         Dim BackupModDirCheckSec As String = mfoldera.Current
                         Dim BackupModDirCheckSecChopA As Integer = BackupModDirCheckSec.LastIndexOf("Data")
                         While MContentsCurrentSec.MoveNext
@@ -276,12 +276,13 @@ Partial Public Class clsCore
                                 frmMain.FMain.UpdateLog("Proceeding with Backup Operation....")
                                 mfoldera = Modfolders.GetEnumerator
                                 While mfoldera.MoveNext
-                                    Dim MContentsCurrentThd As System.Collections.IEnumerator = Modcontents.GetEnumerator
+                                    Dim MContentsCurrentThd As System.Collections.IEnumerator = Directory.GetFiles(mfoldera.Current & "\").GetEnumerator
                                     Dim BackupModDirCheckThd As String = mfoldera.Current
                                     Dim BackupModDirCheckThdChopA As Integer = BackupModDirCheckThd.LastIndexOf("Data")
                                     While MContentsCurrentThd.MoveNext
                                         Console.WriteLine(EAWFullPath & BackupModDirCheckThd.Substring(BackupModDirCheckThdChopA) & "\")
-                                        If System.IO.File.Exists(EAWFullPath & BackupModDirCheckThd.Substring(BackupModDirCheckThdChopA) & "\" & Path.GetFileName(MContentsCurrentThd.Current)) = True Then
+                                        ' A file that the mod's base Data has just copied there is not an original.
+                                        If System.IO.File.Exists(EAWFullPath & BackupModDirCheckThd.Substring(BackupModDirCheckThdChopA) & "\" & Path.GetFileName(MContentsCurrentThd.Current)) = True And System.IO.File.Exists(ModPath & BackupModDirCheckThd.Substring(BackupModDirCheckThdChopA) & "\" & Path.GetFileName(MContentsCurrentThd.Current)) = False Then
                                             Console.WriteLine("File Exists!")
                                             If System.IO.File.Exists(EAWFullPath & BackupModDirCheckThd.Substring(BackupModDirCheckThdChopA) & "\" & Path.GetFileName(MContentsCurrentThd.Current) & ".eawmm") = True Then
                                                 Console.WriteLine("Backup Exists, no need for another!!")
@@ -401,7 +402,7 @@ Partial Public Class clsCore
                                 frmMain.FMain.UpdateLog("Proceeding with Backup Operation....")
                                 mfoldera = Modfolders.GetEnumerator
                                 While mfoldera.MoveNext
-                                    Dim MContentsCurrentSec As System.Collections.IEnumerator = Modcontents.GetEnumerator
+                                    Dim MContentsCurrentSec As System.Collections.IEnumerator = Directory.GetFiles(mfoldera.Current & "\").GetEnumerator
                                     Dim BackupModDirCheck As String = mfoldera.Current
                                     Dim BackupModDirCheckChopA As Integer = BackupModDirCheck.LastIndexOf("Data")
                                     While MContentsCurrentSec.MoveNext

@@ -69,6 +69,8 @@ Partial Public Class clsCore
         'Try to open the config file for the mod manager to make sure it exists
         Try
             fs = New FileStream("eawmm.cfg", FileMode.Open, FileAccess.ReadWrite)
+            ' An empty file is what a first run that failed part-way leaves, so this is a first run.
+            If fs.Length = 0 Then firstrun = True
         Catch ex As Exception
             Console.WriteLine(ex.Message)                                                                       'show errors in console
             fs = New FileStream("eawmm.cfg", FileMode.CreateNew, FileAccess.Write)                            'Make sure file exists

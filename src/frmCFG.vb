@@ -48,8 +48,8 @@ Public Class frmCFG
                 file_DemoPath.ShowDialog()
             End If
         Else
-            ' Existence is checked on the stored clsCore.EAWDPath, not on the text box contents.
-            If File.Exists(clsCore.EAWDPath) = True Then
+            ' Existence is checked on the text box, which holds a path just picked in the file picker.
+            If File.Exists(txtDemoPath.Text) = True Then
                 file_DemoPath.InitialDirectory = txtDemoPath.Text
                 file_DemoPath.FileName = txtDemoPath.Text
                 file_DemoPath.ShowDialog()
@@ -145,7 +145,7 @@ Public Class frmCFG
                 file_FullPath.ShowDialog()
             End If
         Else
-            If File.Exists(clsCore.EAWPath) = True Then
+            If File.Exists(txtFullPath.Text) = True Then
                 file_FullPath.InitialDirectory = txtFullPath.Text
                 file_FullPath.FileName = txtFullPath.Text
                 file_FullPath.ShowDialog()

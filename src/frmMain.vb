@@ -1215,7 +1215,7 @@ Public Class frmMain
 
                         Do Until CataNodeSearch = tre_Catagories.GetNodeCount(False)
 
-                            If tre_Catagories.Nodes(CataNodeSearch).Text = CataNames.Item(CataNodeSearch2) Then
+                            If tre_Catagories.Nodes(CataNodeSearch).Text = tre_Catagories.SelectedNode.Parent.Text Then
                                 Console.WriteLine(tre_Catagories.Nodes(CataNodeSearch).Text)
                                 CatagoryNodeNum = CataNodeSearch
                             End If
@@ -1313,7 +1313,7 @@ Public Class frmMain
 
                         Do Until CataNodeSearch = tre_Catagories.GetNodeCount(False)
 
-                            If tre_Catagories.Nodes(CataNodeSearch).Text = CataNames.Item(CataNodeSearch2) Then
+                            If tre_Catagories.Nodes(CataNodeSearch).Text = tre_Catagories.SelectedNode.Parent.Text Then
                                 Console.WriteLine(tre_Catagories.Nodes(CataNodeSearch).Text)
                                 CatagoryNodeNum = CataNodeSearch
                             End If
@@ -1365,7 +1365,7 @@ Public Class frmMain
 
                     Do Until CataNodeSearch = tre_Catagories.GetNodeCount(False)
 
-                        If tre_Catagories.Nodes(CataNodeSearch).Text = CataNames.Item(CataNodeSearch2) Then
+                        If tre_Catagories.Nodes(CataNodeSearch).Text = tre_Catagories.SelectedNode.Parent.Text Then
                             Console.WriteLine(tre_Catagories.Nodes(CataNodeSearch).Text)
                             CatagoryNodeNum = CataNodeSearch
                         End If
@@ -1668,6 +1668,11 @@ Public Class frmMain
             tre_Catagories.SelectedNode = tre_Catagories.Nodes(0)
 
             CataIsSubCata.Item(CatagoryNodeNum) = destcata
+            ' Load places a sub-category under a parent listed before it, so it moves to the end.
+            For Each CataList As ArrayList In New ArrayList() {CataNames, CataFolders, CataHardcoded, CataNotDelete, CataIsSubCata, CataSubDepend}
+                CataList.Add(CataList(CatagoryNodeNum))
+                CataList.RemoveAt(CatagoryNodeNum)
+            Next
 
             CurrMod = 0
 

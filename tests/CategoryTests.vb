@@ -62,7 +62,7 @@ Public Class CategoryTests
     <Fact>
     Public Sub EditRenamesACategoryAndItsFolderAndKeepsItsMods()
         Dim folder As String = NewWorkFolder()
-        WriteMod(folder & "/mods/OTHER_CAT", "a.mod", "A", {})
+        WriteMod(folder & "/mods/OTHER_CAT", "a.mod", "A", {"Data/XML/a.xml"})
         Dim main As frmMain = StartProgram()
         main.tre_Catagories.SelectedNode = Node(main.tre_Catagories.Nodes, "Other")
         Assert.Equal(1, WithModal(Sub() main.CMI_Edit.PerformClick(),
@@ -74,10 +74,14 @@ Public Class CategoryTests
                               End Sub))
         Assert.True(File.Exists(folder & "/mods/OTHERS/a.mod"))
         Assert.Equal({"A"}, Names(Node(main.tre_Catagories.Nodes, "Others").Nodes))
+        Insert(main, Node(main.tre_Catagories.Nodes, "Others"), True, "Sub", "SUB\", "A")
+        main.tre_Catagories.SelectedNode = Node(main.tre_Catagories.Nodes, "Others", "Sub")
+        main.EditCatagory(True, "Renamed", "RENAMED\", "Sub", "A", True)
+        Assert.True(File.Exists(folder & "/mods/OTHERS/RENAMED/a.mod"))
         main.SaveonQuit()
 
         main = StartProgram()
-        Assert.Equal({"A"}, Names(Node(main.tre_Catagories.Nodes, "Others").Nodes))
+        Assert.Equal({"A"}, Names(Node(main.tre_Catagories.Nodes, "Others", "Renamed").Nodes))
         main.tre_Catagories.SelectedNode = Node(main.tre_Catagories.Nodes, "Others")
         Dim shown As String = ""
         WithModal(Sub() main.CMI_Edit.PerformClick(),
@@ -144,7 +148,12 @@ Public Class CategoryTests
         Dim main As frmMain = StartProgram()
         Insert(main, Node(main.tre_Catagories.Nodes, "Other"), True, "Sub", "SUB\", "B")
         Assert.Contains("Error Code: 10", Move(main, Node(main.tre_Catagories.Nodes, "Other", "Sub"), "Other", "Root"))
-        Move(main, Node(main.tre_Catagories.Nodes, "Other", "Sub"), "Minor Mods", "Root")
+        Insert(main, Node(main.tre_Catagories.Nodes, "Other"), False, "Later", "\LATER\")
+        Move(main, Node(main.tre_Catagories.Nodes, "Other", "Sub"), "Later", "Root")
+        main.SaveonQuit()
+        main = StartProgram()
+        Assert.Equal({"B"}, Names(Node(main.tre_Catagories.Nodes, "Later", "Sub").Nodes))
+        Move(main, Node(main.tre_Catagories.Nodes, "Later", "Sub"), "Minor Mods", "Root")
         Assert.True(File.Exists(folder & "/mods/MINORM_CAT/SUB/b.mod"))
         Assert.Equal({"B"}, Names(Node(main.tre_Catagories.Nodes, "Minor Mods", "Sub").Nodes))
 

@@ -65,12 +65,33 @@ Public Class ModTests
         Assert.Equal(3, Node(main.tre_Catagories.Nodes, "A").ImageIndex)
     End Sub
 
+    <Fact>
+    Public Sub ActivateAndDeactivateLeaveAGameFileOfTheSameNameInAnotherFolderAlone()
+        Dim folder As String = NewWorkFolder()
+        WriteMod(folder & "/mods", "c.mod", "C", {"Data/Art/GameConstants.xml", "Data/XML/c.xml"})
+        WriteMod(folder & "/mods", "a.mod", "A", {"Data/XML/a.xml"})
+        Dim main As frmMain = StartProgram()
+        main.tre_Catagories.SelectedNode = Node(main.tre_Catagories.Nodes, "C")
+        main.btnActivate.PerformClick()
+        Assert.Equal("game", GameData(folder, "XML/GameConstants.xml"))
+        main.tre_Catagories.SelectedNode = Node(main.tre_Catagories.Nodes, "C")
+        main.CMI_Deactive.PerformClick()
+
+        main.tre_Catagories.SelectedNode = Node(main.tre_Catagories.Nodes, "A")
+        main.btnActivate.PerformClick()
+        main.tre_Catagories.SelectedNode = Node(main.tre_Catagories.Nodes, "C")
+        WithModal(Sub() main.btnActivate.PerformClick(), Sub(question) Click(question, "Yes"))
+        main.tre_Catagories.SelectedNode = Node(main.tre_Catagories.Nodes, "C")
+        main.CMI_Deactive.PerformClick()
+        Assert.Equal("game", GameData(folder, "XML/GameConstants.xml"))
+    End Sub
+
     Private Const TwoOptions As String = "[OPTIONS]" & vbCrLf & "0 = Easy" & vbCrLf & "{Easy\}" & vbCrLf & "1 = Hard" & vbCrLf & "{Hard\}" & vbCrLf & "[/OPTIONS]" & vbCrLf
 
     <Fact>
     Public Sub ActivateWithOptionsCopiesThePickedOptionAndAsksWhenAnotherModIsActive()
         Dim folder As String = NewWorkFolder()
-        WriteMod(folder & "/mods", "a.mod", "A", {"Data/XML/GameConstants.xml", "Hard/Data/XML/hard.xml", "Easy/Data/XML/easy.xml"}, extra:=TwoOptions)
+        WriteMod(folder & "/mods", "a.mod", "A", {"Data/XML/GameConstants.xml", "Data/XML/hard.xml", "Hard/Data/XML/hard.xml", "Easy/Data/XML/easy.xml"}, extra:=TwoOptions)
         WriteMod(folder & "/mods", "b.mod", "B", {"Data/XML/b.xml"})
         Dim main As frmMain = StartProgram()
         main.tre_Catagories.SelectedNode = Node(main.tre_Catagories.Nodes, "A")
@@ -81,7 +102,9 @@ Public Class ModTests
                                   Click(picker, "Continue")
                               End Sub))
         Assert.Equal("A", GameData(folder, "XML/hard.xml"))
+        Assert.False(File.Exists(Path.Combine(folder, "retail/GameData/Data/XML/hard.xml.eawmm")))
         Assert.False(File.Exists(Path.Combine(folder, "retail/GameData/Data/XML/easy.xml")))
+        Assert.Single(Text.RegularExpressions.Regex.Matches(main.txtLog.Text, "Mod Option: Hard Picked!"))
         Assert.Equal(1, CInt(clsCore.ModsActiveOpt(clsCore.ModsName.IndexOf("A"))))
 
         main.tre_Catagories.SelectedNode = Node(main.tre_Catagories.Nodes, "B")
@@ -106,11 +129,21 @@ Public Class ModTests
         Dim main As frmMain = StartProgram()
         main.CreateNewCatagory(True, "Sub", "SUB\", "Major Mods", "Base", True)
         WriteMod(folder & "/mods/MAJORM_CAT/SUB", "child.mod", "Child", {"Data/XML/child.xml"}, depend:="Yes")
+        ' A dependency chosen later in Edit may stay in the mods folder itself.
+        WriteMod(folder & "/mods", "root.mod", "Root", {"Data/XML/root.xml"})
+        main.CreateNewCatagory(True, "Sub2", "SUB2\", "Major Mods", "None", True)
+        main.tre_Catagories.SelectedNode = Node(main.tre_Catagories.Nodes, "Major Mods", "Sub2")
+        main.EditCatagory(True, "Sub2", "SUB2\", "Sub2", "Root", True)
+        WriteMod(folder & "/mods/MAJORM_CAT/SUB2", "child2.mod", "Child2", {"Data/XML/child2.xml"}, depend:="Yes")
         main.SaveonQuit()
 
         main = StartProgram()
-        main.tre_Catagories.SelectedNode = Node(main.tre_Catagories.Nodes, "Major Mods", "Sub", "Child")
+        main.tre_Catagories.SelectedNode = Node(main.tre_Catagories.Nodes, "Major Mods", "Sub2", "Child2")
         main.btnActivate.PerformClick()
+        Assert.Equal("Root", GameData(folder, "XML/root.xml"))
+        Assert.Equal("Child2", GameData(folder, "XML/child2.xml"))
+        main.tre_Catagories.SelectedNode = Node(main.tre_Catagories.Nodes, "Major Mods", "Sub", "Child")
+        WithModal(Sub() main.btnActivate.PerformClick(), Sub(question) Click(question, "Yes"), Sub(question) Click(question, "Yes"))
         Assert.Equal("Base", GameData(folder, "XML/base.xml"))
         Assert.Equal("Child", GameData(folder, "XML/child.xml"))
         Assert.True(clsCore.ModsActive(clsCore.ModsName.IndexOf("Base")))
@@ -147,19 +180,21 @@ Public Class ModTests
         Dim sections() As String = {
             "[OPTIONS]" & vbCrLf & "0 = Easy" & vbCrLf & "{Easy\}" & vbCrLf & "[/OPTIONS]",
             "[OPTIONS]" & vbCrLf & "0 = Easy" & vbCrLf & "{Easy\}" & vbCrLf & "1 = Hard" & vbCrLf & "{Hard\}" & vbCrLf & "3 = Odd" & vbCrLf & "{Odd\}" & vbCrLf & "[/OPTIONS]",
-            "[OPTIONS]" & vbCrLf & "0 = Easy" & vbCrLf & "{Easy\}" & vbCrLf & "1 = Hard" & vbCrLf & "{Hard\}" & vbCrLf & "2 = Mad" & vbCrLf & "{Mad\}" & vbCrLf & "3 = Odd" & vbCrLf & "Odd\" & vbCrLf & "[/OPTIONS]"}
-        For i As Integer = 0 To 2
+            "[OPTIONS]" & vbCrLf & "0 = Easy" & vbCrLf & "{Easy\}" & vbCrLf & "1 = Hard" & vbCrLf & "{Hard\}" & vbCrLf & "2 = Mad" & vbCrLf & "{Mad\}" & vbCrLf & "3 = Odd" & vbCrLf & "Odd\" & vbCrLf & "[/OPTIONS]",
+            "[OPTIONS]" & vbCrLf & "0 = Easy" & vbCrLf & "{Easy\}",
+            "[OPTIONS]" & vbCrLf & "0 = Easy" & vbCrLf & "[/OPTIONS]"}
+        For i As Integer = 0 To 4
             WriteMod(folder & "/mods", "m" & i & ".mod", "M" & i, {}, extra:=sections(i) & vbCrLf)
         Next
         Dim main As frmMain = StartProgram()
         Dim outcomes As New List(Of String)
-        For i As Integer = 0 To 2
+        For i As Integer = 0 To 4
             clsCore.ModOpts.Clear()
             main.txtLog.Text = ""
             frmMain.CCore.CheckModOptions(clsCore.ModsFileName.IndexOf("m" & i & ".mod"))
             outcomes.Add(If(main.txtLog.Text.Contains("parasing sucessfull"), String.Join(",", clsCore.ModOpts.Cast(Of String)()), "rejected"))
         Next
-        Assert.Equal({"rejected", "rejected", "Easy,Hard,Mad"}, outcomes.ToArray())
+        Assert.Equal({"rejected", "rejected", "Easy,Hard,Mad", "rejected", "rejected"}, outcomes.ToArray())
     End Sub
 
 End Class

@@ -48,6 +48,13 @@ Public Class SettingsTests
                                       Dim config As frmCFG = CType(window, frmCFG)
                                       WithModal(Sub() config.bttnFPEdit.PerformClick(), Sub(box) Click(box, "No"))
                                       Assert.Equal("Full Version Not Installed/Specified", config.txtFullPath.Text)
+                                      Assert.Equal("N/A", clsCore.EAWPath)
+                                      ' An exe just picked in the file picker is checked, not the path stored before.
+                                      config.txtFullPath.Text = GameExe(folder, "retail")
+                                      Dim opened As String = ""
+                                      WithModal(Sub() config.bttnFPEdit.PerformClick(), Sub(picker) opened = picker.Text)
+                                      Assert.NotEqual("EAW Retail Path Not Found Dialog", opened)
+                                      config.txtFullPath.Text = "Full Version Not Installed/Specified"
                                       WithModal(Sub() config.bttnDPEdit.PerformClick(), Sub(box) Click(box, "Yes"), Sub(errorWindow) shown = AllText(errorWindow), Sub(picker) picker.Close())
                                       config.Button1.PerformClick()
                                   End Sub))

@@ -14,6 +14,13 @@ Public Class StartTests
         Assert.Equal(6, main.tre_Catagories.Nodes.Count)
         Assert.Contains("eawmm.cfg found! Information loaded!", main.txtLog.Text)
         Assert.EndsWith("\GameData\sweaw.exe", clsCore.EAWPath)
+
+        ' A first start that failed part-way leaves an empty eawmm.cfg; the next start is a first start.
+        File.WriteAllText(Path.Combine(folder, "eawmm.cfg"), "")
+        clsCore.CataNames.Clear()
+        main = StartProgram()
+        Assert.Equal(6, main.tre_Catagories.Nodes.Count)
+        Assert.NotEqual(0L, New FileInfo(Path.Combine(folder, "eawmm.cfg")).Length)
     End Sub
 
 End Class
