@@ -126,8 +126,8 @@ verstart:
             End If
         End If
 modstart:
-        ' The mod counts as active from here on. Only the two no-Data failure paths below set it
-        ' back to False.
+        ' The mod counts as active from here on. Only the no-Data failure paths below set it back
+        ' to False.
         ModsActive(mod2) = True
         If ModHasOpts = True Then
             frmMain.FMain.UpdateLog("Mod has options! Prompting user to select an option.")
@@ -546,8 +546,10 @@ NoDirect:
                     GoTo FinAct
                 End If
             Else
-                ' With no Data folder and no options, the method ends with no log line, and
-                ' ModsActive keeps the True set at modstart.
+                ' With no Data folder and no options nothing is copied, so the mod is marked
+                ' inactive again.
+                frmMain.FMain.UpdateLog("Mod Activation Failed! Mod Skipped!")
+                ModsActive(mod2) = False
                 GoTo FinAct
             End If
         End If

@@ -116,8 +116,8 @@ Partial Public Class clsCore
                 EAWFullPath = EAWFullPath & "GameData\"
                 Console.WriteLine(EAWFullPath)
             End If
-            ' The mod is marked active before any file is copied. Only the no-Data option branches
-            ' below set it back to False.
+            ' The mod is marked active before any file is copied. Only the no-Data branches below
+            ' set it back to False.
             ModsActive.Item(ModIndex) = True
             If ModHasOpts Then
                 frmMain.FMain.UpdateLog("Mod Sub-Dependent has options! Prompting user to select an option.")
@@ -346,7 +346,7 @@ Partial Public Class clsCore
                 Console.WriteLine("DATA Dosn't Exist")
                 frmMain.FMain.UpdateLog(ModsName.Item(ModIndex) & " - Doesn't Have a Data Directory, Checking For Mod Options...")
                 ' Without a Data folder, only a picked option can supply files. When the mod has
-                ' no options, nothing is copied.
+                ' no options, nothing is copied and the mod is marked inactive again.
                 If ModHasOpts = True Then
                     modfiles.Clear()
                     Modfolders.Clear()
@@ -484,6 +484,8 @@ Partial Public Class clsCore
                         frmMain.FMain.prgsBar.Value = 0
                     End If
                 Else
+                    frmMain.FMain.UpdateLog("Sub-Depedent Mod Activation Failed! Mod Skipped!")
+                    ModsActive.Item(ModIndex) = False
                 End If
             End If
         End If

@@ -12,13 +12,12 @@ Public Class frmAdd
     End Sub
 
     Private Sub btnCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCancel.Click
-        frmMain.FMain.UpdateLog("Attempt to add catagory/sub-catagory canceled by user!")
         Close()
     End Sub
 
+    ' Every close but a successful add is a cancel.
     Private Sub frmAdd_Close(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Closed
-        frmMain.FMain.UpdateLog("Attempt to add catagory/sub-catagory canceled by user!")
-        Close()
+        If DialogResult <> Windows.Forms.DialogResult.OK Then frmMain.FMain.UpdateLog("Attempt to add catagory/sub-catagory canceled by user!")
     End Sub
 
     ''' <summary>
@@ -52,6 +51,8 @@ Public Class frmAdd
     Public Sub LoadAdd(ByVal SelectedCata As Object)
         'NOTE: SelectedCata is to be the catagorey that was selected before we opened a new window this is so we can load it into the sub-categorey if it was a sub-catagorey 
         CataName = SelectedCata
+        ' The form is shown again and again, so the last add's result is cleared.
+        DialogResult = Windows.Forms.DialogResult.None
         IsSubCata = False
         ' "None" always stays at index 0, so the list has a valid default choice.
         cmbDependt.Items.Clear()
@@ -190,6 +191,6 @@ Public Class frmAdd
         ' txtSubCatAdd holds the category LoadAdd resolved: a selected sub-category gives its parent.
         frmMain.FMain.CreateNewCatagory(IsSubCata, txtName.Text, txtDir.Text, txtSubCatAdd.Text, cmbDependt.Text, IsCataDeletable)
         'Create the new catagory/sub-catagory
-        Close()
+        DialogResult = Windows.Forms.DialogResult.OK
     End Sub
 End Class

@@ -12,13 +12,12 @@ Partial Public Class frmEdit
     Dim IsSubCata As Boolean
     Dim IsCataDeletable As Boolean
     Dim CataName As String
+    ' Every close but a successful edit is a cancel.
     Private Sub frmEdit_Close(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Closed
-        frmMain.FMain.UpdateLog("Attempt to edit catagory/sub-catagory canceled by user!")
-        Me.Close()
+        If Me.DialogResult <> Windows.Forms.DialogResult.OK Then frmMain.FMain.UpdateLog("Attempt to edit catagory/sub-catagory canceled by user!")
     End Sub
 
     Private Sub btnCancel_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnCancel.Click
-        frmMain.FMain.UpdateLog("Attempt to edit catagory/sub-catagory canceled by user!")
         Me.Close()
     End Sub
     ''' <summary>
@@ -27,6 +26,8 @@ Partial Public Class frmEdit
     ''' </summary>
     Public Sub LoadAdd(ByVal SelectedCata As Object)
         CataName = SelectedCata
+        ' The form is shown again and again, so the last edit's result is cleared.
+        Me.DialogResult = Windows.Forms.DialogResult.None
         Dim i As Double = clsCore.CataNames.IndexOf(SelectedCata)
         ' "N/A" marks a top-level category. Any other value is the parent category's name, which
         ' is looked up by name further down. Only sub-categories may pick a dependent.
@@ -202,7 +203,7 @@ Partial Public Class frmEdit
         ' CataName is the name held before editing, so the main window can find the entry even
         ' when the name changed.
         frmMain.FMain.EditCatagory(IsSubCata, txtName.Text, txtDir.Text, CataName, cmbDependt.Text, IsCataDeletable)
-        Me.Close()
+        Me.DialogResult = Windows.Forms.DialogResult.OK
     End Sub
 
     ''' <summary>

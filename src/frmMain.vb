@@ -2044,8 +2044,8 @@ Public Class frmMain
         prgsBar.Value = 0
         StatusBool = True
         tmrStatus.Enabled = True
-        btnActivate.Enabled = False
-        CMI_Active.Enabled = False
+        btnDeActivate.Enabled = False
+        CMI_Deactive.Enabled = False
         tre_Catagories.Enabled = False
         prgsBar.Step = 1
         Console.WriteLine(ModsName.IndexOf(tre_Catagories.SelectedNode.Text).ToString)
@@ -2055,8 +2055,8 @@ Public Class frmMain
         StatusBool = False
         tre_Catagories.Enabled = True
         prgsBar.Visible = False
-        btnDeActivate.Enabled = True
-        CMI_Deactive.Enabled = True
+        btnActivate.Enabled = True
+        CMI_Active.Enabled = True
         If ModsEAWVer.Item(ModsName.IndexOf(tre_Catagories.SelectedNode.Text)) = "DEMO" Then
             tre_Catagories.SelectedNode.ImageIndex = 1
             tre_Catagories.SelectedNode.SelectedImageIndex = 1

@@ -4,15 +4,16 @@ Public Class frmMove
     Dim issubcata As Boolean
     Dim ismod As Boolean
     Private Sub btnCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCancel.Click
-        frmMain.FMain.UpdateLog("Moving Mod/Sub-Catagory Canceled by User!")
         Me.Close()
     End Sub
+    ' Every close but a successful move is a cancel.
     Private Sub frmMove_Close(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Closed
-        frmMain.FMain.UpdateLog("Moving Mod/Sub-Catagory Canceled by User!")
-        Me.Close()
+        If Me.DialogResult <> Windows.Forms.DialogResult.OK Then frmMain.FMain.UpdateLog("Moving Mod/Sub-Catagory Canceled by User!")
     End Sub
     Sub LoadMove(ByVal SelectedNode)
         SelectedItem = CStr(SelectedNode)
+        ' The form is shown again and again, so the last move's result is cleared.
+        Me.DialogResult = Windows.Forms.DialogResult.None
 
         Me.txtName.Text = CStr(SelectedNode)
 
@@ -135,7 +136,7 @@ Public Class frmMove
         frmMain.FMain.UpdateLog("Moving of Mod/Sub-Catagory Is Vaild! Proceeding...")
         ' Passes the combo texts, so no category reaches MoveNode as the literal text Root.
         frmMain.FMain.MoveNode(issubcata, ismod, SelectedItem, cmbCatas.Text, cmbSubCatas.Text)
-        Me.Close()
+        Me.DialogResult = Windows.Forms.DialogResult.OK
 
     End Sub
 
