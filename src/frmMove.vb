@@ -1,4 +1,4 @@
-Imports LSI.Win32
+Imports Microsoft.Win32
 Public Class frmMove
     Dim SelectedItem As String
     Dim issubcata As Boolean
