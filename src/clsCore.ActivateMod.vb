@@ -17,32 +17,32 @@ Partial Public Class clsCore
         ' mod lists. The method asks for confirmation when other mods are on, resolves the mod
         ' folder and builds the GameData path. It then copies the mod's Data tree, and after that
         ' the chosen option's Data tree over it.
-        Dim mod2 As Double = modselected
-        Dim modsa As IEnumerator = ModsActive.GetEnumerator()
-        Dim modsc As String = ""
-        Dim modsb As Double = 0
-        Dim modsd As Double = 0
-        ' Counts the active mods and collects their names for the prompt. modsb stays in step with
-        ' the position in ModsActive, so ModsName(modsb) is the matching name.
-        Do While modsa.MoveNext
-            If modsa.Current = True Then
-                modsd += 1
-                modsc += vbCrLf & ModsName(modsb)
-                modsb += 1
+        Dim ModIndex As Double = modselected
+        Dim ModsCurrentAct As IEnumerator = ModsActive.GetEnumerator()
+        Dim ActiveMods As String = ""
+        Dim ModPos As Double = 0
+        Dim ActiveCount As Double = 0
+        ' Counts the active mods and collects their names for the prompt. ModPos stays in step with
+        ' the position in ModsActive, so ModsName(ModPos) is the matching name.
+        Do While ModsCurrentAct.MoveNext
+            If ModsCurrentAct.Current = True Then
+                ActiveCount += 1
+                ActiveMods += vbCrLf & ModsName(ModPos)
+                ModPos += 1
             Else
-                modsb += 1
+                ModPos += 1
             End If
         Loop
-        Console.WriteLine(modsd.ToString)
+        Console.WriteLine(ActiveCount.ToString)
         ' With nothing active, the prompt is skipped and the backup passes below will run.
-        If modsd >= 1 Then
+        If ActiveCount >= 1 Then
             OtherModsActive = True
         Else
             OtherModsActive = False
             GoTo CoreBegin
         End If
         If OtherModsActive = True Then
-            If MessageBox.Show("The Following mods are currently active:" & modsc _
+            If MessageBox.Show("The Following mods are currently active:" & ActiveMods _
                         & vbCrLf & "Activing this mod could cause the other mods active to not function properly, are you sure you wish to proceede with the activation?" _
                             , "SW:Empire At War Mod Manager - Mod Activation Confirmation", MessageBoxButtons.YesNo, MessageBoxIcon.Question) = DialogResult.No Then
                 frmMain.FMain.UpdateLog("Mod Activation Failed! Aborted by user!")
@@ -60,7 +60,7 @@ Partial Public Class clsCore
                 Modcontents.TrimToSize()
                 ModOpts.TrimToSize()
                 ModOptFolder.TrimToSize()
-                ModsActive(mod2) = False
+                ModsActive(ModIndex) = False
                 frmMain.FMain.prgsBar.Value = 0
                 Exit Sub
             End If
@@ -68,12 +68,12 @@ Partial Public Class clsCore
 CoreBegin:
         'First determine if a mod needs to be dependent on another mod, in other words - If the parent mod is not active, then do not let this one be activated!
         If CurrModDepend = "Yes" Then
-            CheckModDepend(mod2)
+            CheckModDepend(ModIndex)
         End If
         'Now that we have determined that dependencies are not the issue with activating this mod, lets now begin our first imporant step proceeding with activating a mod - making sure it has requred options.
-        CheckModOptions(mod2)
+        CheckModOptions(ModIndex)
         'since EAW Mods can be stored in Catagories, first we must find out if the current mod is in a catagory first:
-        If ModsCata(mod2) = "N/A" Then
+        If ModsCata(ModIndex) = "N/A" Then
             'since our mod is not within a Catagory, the current mod path should be same of that found in the ModName column of the catagory. - so if mod3 is not N/A, then current mod path =(APP\mods\(currmodpath+currmodname))
             CurrModPath = appDir + "\mods\" + CurrModPath
 
@@ -82,27 +82,26 @@ CoreBegin:
             ' start and end with "\". Example: appDir "C:\Tool", category folder "\Space\" and mod
             ' folder "Rebels\" give "C:\Tool\mods\Space\Rebels\". A category name missing from
             ' CataNames makes IndexOf return -1, and the Item lookup then throws.
-            If ModsinSubCata(mod2) = "N/A" Then
-                CurrModPath = appDir + "\mods" + CataFolders.Item(CataNames.IndexOf(ModsCata.Item(mod2))) + CurrModPath
+            If ModsinSubCata(ModIndex) = "N/A" Then
+                CurrModPath = appDir + "\mods" + CataFolders.Item(CataNames.IndexOf(ModsCata.Item(ModIndex))) + CurrModPath
             Else
                 ' A sub-category folder goes between the category folder and the mod folder,
                 ' looked up in the same CataNames/CataFolders pair.
-                CurrModPath = appDir + "\mods" + CataFolders.Item(CataNames.IndexOf(ModsCata.Item(mod2))) + CataFolders.Item(CataNames.IndexOf(ModsinSubCata.Item(mod2))) + CurrModPath
+                CurrModPath = appDir + "\mods" + CataFolders.Item(CataNames.IndexOf(ModsCata.Item(ModIndex))) + CataFolders.Item(CataNames.IndexOf(ModsinSubCata.Item(ModIndex))) + CurrModPath
             End If
         End If
 DirectExist:
         ' Leaves without touching ModsActive or the work lists, and progress is not reset.
         If Directory.Exists(CurrModPath) = False Then
-            Dim CustErrMsg As String = "Path Does Not Exist"
             frmMain.FMain.UpdateLog("!!!ERROR!!! - Activaing Mod Failed! Mod Directory Not Found! - See Error Window!")
-            checkme.Errorhandle(CustErrMsg, 65, 16, True)
+            checkme.Errorhandle("Path Does Not Exist", 65, 16, True)
             GoTo FinAct
         End If
         Console.WriteLine(CurrModPath)
         'Ok now we should start perparing to activating the mod... Firstly, we should decide if we wish to activate the mod is Full EAW or the DEMO version of EAW.
 verstart:
         ' Only "DEMO" selects the demo path. Any other value uses the full install.
-        If ModsEAWVer(mod2) = "DEMO" Then
+        If ModsEAWVer(ModIndex) = "DEMO" Then
             EAWFullPath = EAWDPath
             formatDir()
             Console.WriteLine(EAWFullPath)
@@ -128,7 +127,7 @@ verstart:
 modstart:
         ' The mod counts as active from here on. Only the no-Data failure paths below set it back
         ' to False.
-        ModsActive(mod2) = True
+        ModsActive(ModIndex) = True
         If ModHasOpts = True Then
             frmMain.FMain.UpdateLog("Mod has options! Prompting user to select an option.")
             ' Shown modally, so ModOptPickNum is set before it is read below.
@@ -138,7 +137,7 @@ modstart:
 
         ' CurrModPath ends with "\", so this tests "<mod>\Data\".
         If Directory.Exists(CurrModPath & "Data\") = True Then
-            frmMain.FMain.UpdateLog(ModsName(mod2) & " - Has a Data Directory, Proceeding with Activation...")
+            frmMain.FMain.UpdateLog(ModsName(ModIndex) & " - Has a Data Directory, Proceeding with Activation...")
 
             ' The Data root is listed first so its own files are copied and its path maps to
             ' "Data" itself.
@@ -176,12 +175,12 @@ modstart:
             Dim modsdirs As IEnumerator = Modfolders.GetEnumerator()
             Do While modsdirs.MoveNext()
 
-                Dim modcz As String = modsdirs.Current
+                Dim ModFolder As String = modsdirs.Current
                 ' The target keeps the part of the path from the last "Data" onward. Example:
                 ' "C:\Tool\mods\Rebels\Data\Art\Models" maps to EAWFullPath & "Data\Art\Models\",
                 ' giving "C:\EAW\GameData\Data\Art\Models\".
-                If Directory.Exists(EAWFullPath & modcz.Substring(modcz.LastIndexOf("Data")) & "\") = False Then
-                    Directory.CreateDirectory(EAWFullPath & modcz.Substring(modcz.LastIndexOf("Data")) & "\")
+                If Directory.Exists(EAWFullPath & ModFolder.Substring(ModFolder.LastIndexOf("Data")) & "\") = False Then
+                    Directory.CreateDirectory(EAWFullPath & ModFolder.Substring(ModFolder.LastIndexOf("Data")) & "\")
                 End If
             Loop
 
@@ -189,23 +188,23 @@ modstart:
             ' is never replaced, so the first saved original survives repeated activations.
             If OtherModsActive = False Then
                 frmMain.FMain.UpdateLog("Proceeding with Backup Operation....")
-                Dim modsaaa As IEnumerator = Modfolders.GetEnumerator()
-                Do While modsaaa.MoveNext()
-                    Dim modsbbb As IEnumerator = Directory.GetFiles(modsaaa.Current & "\").GetEnumerator()
+                Dim BackupFolders As IEnumerator = Modfolders.GetEnumerator()
+                Do While BackupFolders.MoveNext()
+                    Dim BackupFiles As IEnumerator = Directory.GetFiles(BackupFolders.Current & "\").GetEnumerator()
 
-                    Dim modcyyy As String = modsaaa.Current
-                    Do While modsbbb.MoveNext()
-                        Console.WriteLine(EAWFullPath & modcyyy.Substring(modcyyy.LastIndexOf("Data")) & "\")
-                        If File.Exists(EAWFullPath & modcyyy.Substring(modcyyy.LastIndexOf("Data")) & "\" & Path.GetFileName(modsbbb.Current)) = True Then
+                    Dim BackupFolder As String = BackupFolders.Current
+                    Do While BackupFiles.MoveNext()
+                        Console.WriteLine(EAWFullPath & BackupFolder.Substring(BackupFolder.LastIndexOf("Data")) & "\")
+                        If File.Exists(EAWFullPath & BackupFolder.Substring(BackupFolder.LastIndexOf("Data")) & "\" & Path.GetFileName(BackupFiles.Current)) = True Then
                             Console.WriteLine("File Exists!")
-                            If File.Exists(EAWFullPath & modcyyy.Substring(modcyyy.LastIndexOf("Data")) & "\" & Path.GetFileName(modsbbb.Current) & ".eawmm") = True Then
+                            If File.Exists(EAWFullPath & BackupFolder.Substring(BackupFolder.LastIndexOf("Data")) & "\" & Path.GetFileName(BackupFiles.Current) & ".eawmm") = True Then
                                 Console.WriteLine("Backup Exists, no need for another!!")
                             Else
                                 Console.WriteLine("No Backup exists, so make it one!!!")
                                 ' Moves the game's file aside. The copy below then writes the mod
                                 ' file under the original name.
-                                Rename(EAWFullPath & modcyyy.Substring(modcyyy.LastIndexOf("Data")) & "\" & Path.GetFileName(modsbbb.Current), EAWFullPath & modcyyy.Substring(modcyyy.LastIndexOf("Data")) & "\" & Path.GetFileName(modsbbb.Current) & ".eawmm")
-                                frmMain.FMain.UpdateLog(Path.GetFileName(modsbbb.Current) & ".eawmm - Backup Created!")
+                                Rename(EAWFullPath & BackupFolder.Substring(BackupFolder.LastIndexOf("Data")) & "\" & Path.GetFileName(BackupFiles.Current), EAWFullPath & BackupFolder.Substring(BackupFolder.LastIndexOf("Data")) & "\" & Path.GetFileName(BackupFiles.Current) & ".eawmm")
+                                frmMain.FMain.UpdateLog(Path.GetFileName(BackupFiles.Current) & ".eawmm - Backup Created!")
                             End If
                         Else
                             Console.WriteLine("File Dosn't Exist!")
@@ -216,20 +215,20 @@ modstart:
                 Loop
             End If
             frmMain.FMain.UpdateLog("Copying Mod Files to Empire At War Directory...")
-            Dim mods1 As IEnumerator = Modcontents.GetEnumerator()
+            Dim CopyFiles As IEnumerator = Modcontents.GetEnumerator()
 
-            Dim modcx As String
-            Do While mods1.MoveNext()
-                modcx = Path.GetDirectoryName(mods1.Current)
+            Dim CopyFolder As String
+            Do While CopyFiles.MoveNext()
+                CopyFolder = Path.GetDirectoryName(CopyFiles.Current)
 
                 ' Overwrite is True, so a file already placed there is replaced. Only the backup
                 ' pass above keeps an earlier copy.
-                File.Copy(mods1.Current, EAWFullPath & modcx.Substring(modcx.LastIndexOf("Data")) & "\" & Path.GetFileName(mods1.Current), True)
+                File.Copy(CopyFiles.Current, EAWFullPath & CopyFolder.Substring(CopyFolder.LastIndexOf("Data")) & "\" & Path.GetFileName(CopyFiles.Current), True)
                 frmMain.FMain.prgsBar.PerformStep()
 
-                Console.WriteLine(EAWFullPath & modcx.Substring(modcx.LastIndexOf("Data")) & "\" & Path.GetFileName(mods1.Current))
+                Console.WriteLine(EAWFullPath & CopyFolder.Substring(CopyFolder.LastIndexOf("Data")) & "\" & Path.GetFileName(CopyFiles.Current))
                 Console.WriteLine("File Copied!")
-                frmMain.FMain.UpdateLog(EAWFullPath & modcx.Substring(modcx.LastIndexOf("Data")) & "\" & Path.GetFileName(mods1.Current) & " - Copy Sucessfull!")
+                frmMain.FMain.UpdateLog(EAWFullPath & CopyFolder.Substring(CopyFolder.LastIndexOf("Data")) & "\" & Path.GetFileName(CopyFiles.Current) & " - Copy Sucessfull!")
             Loop
 
             If ModHasOpts = True Then
@@ -251,7 +250,7 @@ modstart:
 
                 ' Recorded before the option folder is checked, so it stays set even when that
                 ' folder is missing.
-                ModsActiveOpt(mod2) = ModOptPickNum
+                ModsActiveOpt(ModIndex) = ModOptPickNum
                 ' "N/A" marks a placeholder option. With a base Data folder, the mod is still
                 ' reported activated with the base files only.
                 If curmodopt <> "N/A" Then
@@ -268,53 +267,53 @@ modstart:
                         GetDirectories()
                         frmMain.FMain.prgsBar.PerformStep()
 
-                        Dim mods1o As IEnumerator = Modfolders.GetEnumerator()
+                        Dim OptFolders As IEnumerator = Modfolders.GetEnumerator()
 
-                        Do While mods1o.MoveNext()
-                            Console.WriteLine(mods1o.Current)
+                        Do While OptFolders.MoveNext()
+                            Console.WriteLine(OptFolders.Current)
 
-                            For Each modfo As String In Directory.GetFiles(mods1o.Current & "\")
+                            For Each modfo As String In Directory.GetFiles(OptFolders.Current & "\")
                                 Modcontents.Add(modfo)
                                 frmMain.FMain.UpdateLog(Path.GetFileName(modfo) & " - File Found!")
                             Next
                         Loop
                         frmMain.FMain.prgsBar.PerformStep()
 
-                        Dim mods2o As IEnumerator = Modcontents.GetEnumerator()
-                        Do While mods2o.MoveNext()
-                            Console.WriteLine(mods2o.Current)
+                        Dim OptContents As IEnumerator = Modcontents.GetEnumerator()
+                        Do While OptContents.MoveNext()
+                            Console.WriteLine(OptContents.Current)
                         Loop
 
-                        Dim mods3o As IEnumerator = Modfolders.GetEnumerator()
+                        Dim OptDirs As IEnumerator = Modfolders.GetEnumerator()
 
-                        Do While mods3o.MoveNext()
-                            Dim modcz As String = mods3o.Current
-                            If Directory.Exists(EAWFullPath & modcz.Substring(modcz.LastIndexOf("Data")) & "\") = False Then
-                                Directory.CreateDirectory(EAWFullPath & modcz.Substring(modcz.LastIndexOf("Data")) & "\")
+                        Do While OptDirs.MoveNext()
+                            Dim ModFolder As String = OptDirs.Current
+                            If Directory.Exists(EAWFullPath & ModFolder.Substring(ModFolder.LastIndexOf("Data")) & "\") = False Then
+                                Directory.CreateDirectory(EAWFullPath & ModFolder.Substring(ModFolder.LastIndexOf("Data")) & "\")
                             End If
                         Loop
 
                         If OtherModsActive = False Then
 
                             frmMain.FMain.UpdateLog("Proceeding with Backup Operation....")
-                            Dim mods1ao As IEnumerator = Modfolders.GetEnumerator()
+                            Dim OptBackupFolders As IEnumerator = Modfolders.GetEnumerator()
 
-                            Do While mods1ao.MoveNext()
-                                Dim mods2ao As IEnumerator = Directory.GetFiles(mods1ao.Current & "\").GetEnumerator()
+                            Do While OptBackupFolders.MoveNext()
+                                Dim OptBackupFiles As IEnumerator = Directory.GetFiles(OptBackupFolders.Current & "\").GetEnumerator()
 
-                                Dim modcyyyo As String = mods1ao.Current
+                                Dim OptBackupFolder As String = OptBackupFolders.Current
 
-                                Do While mods2ao.MoveNext()
-                                    Console.WriteLine(EAWFullPath & modcyyyo.Substring(modcyyyo.LastIndexOf("Data")) & "\")
+                                Do While OptBackupFiles.MoveNext()
+                                    Console.WriteLine(EAWFullPath & OptBackupFolder.Substring(OptBackupFolder.LastIndexOf("Data")) & "\")
                                     ' A file that the mod's base Data has just copied there is not an original.
-                                    If File.Exists(EAWFullPath & modcyyyo.Substring(modcyyyo.LastIndexOf("Data")) & "\" & Path.GetFileName(mods2ao.Current)) = True And File.Exists(CurrModPath & modcyyyo.Substring(modcyyyo.LastIndexOf("Data")) & "\" & Path.GetFileName(mods2ao.Current)) = False Then
+                                    If File.Exists(EAWFullPath & OptBackupFolder.Substring(OptBackupFolder.LastIndexOf("Data")) & "\" & Path.GetFileName(OptBackupFiles.Current)) = True And File.Exists(CurrModPath & OptBackupFolder.Substring(OptBackupFolder.LastIndexOf("Data")) & "\" & Path.GetFileName(OptBackupFiles.Current)) = False Then
                                         Console.WriteLine("File Exists!")
-                                        If File.Exists(EAWFullPath & modcyyyo.Substring(modcyyyo.LastIndexOf("Data")) & "\" & Path.GetFileName(mods2ao.Current) & ".eawmm") = True Then
+                                        If File.Exists(EAWFullPath & OptBackupFolder.Substring(OptBackupFolder.LastIndexOf("Data")) & "\" & Path.GetFileName(OptBackupFiles.Current) & ".eawmm") = True Then
                                             Console.WriteLine("Backup Exists, no need for another!!")
                                         Else
                                             Console.WriteLine("No Backup exists, so make it one!!!")
-                                            Rename(EAWFullPath & modcyyyo.Substring(modcyyyo.LastIndexOf("Data")) & "\" & Path.GetFileName(mods2ao.Current), EAWFullPath & modcyyyo.Substring(modcyyyo.LastIndexOf("Data")) & "\" & Path.GetFileName(mods2ao.Current) & ".eawmm")
-                                            frmMain.FMain.UpdateLog(Path.GetFileName(mods2ao.Current) & ".eawmm - Backup Created!")
+                                            Rename(EAWFullPath & OptBackupFolder.Substring(OptBackupFolder.LastIndexOf("Data")) & "\" & Path.GetFileName(OptBackupFiles.Current), EAWFullPath & OptBackupFolder.Substring(OptBackupFolder.LastIndexOf("Data")) & "\" & Path.GetFileName(OptBackupFiles.Current) & ".eawmm")
+                                            frmMain.FMain.UpdateLog(Path.GetFileName(OptBackupFiles.Current) & ".eawmm - Backup Created!")
                                         End If
                                     Else
                                         Console.WriteLine("File Dosn't Exist!")
@@ -327,19 +326,19 @@ modstart:
 
                         frmMain.FMain.UpdateLog("Copying Mod Files to Empire At War Directory...")
                         'copy files to GameData
-                        Dim mods3ao As IEnumerator = Modcontents.GetEnumerator()
+                        Dim OptCopyFiles As IEnumerator = Modcontents.GetEnumerator()
 
-                        Dim modcxo As String
+                        Dim OptCopyFolder As String
 
-                        Do While mods3ao.MoveNext()
-                            modcxo = Path.GetDirectoryName(mods3ao.Current)
+                        Do While OptCopyFiles.MoveNext()
+                            OptCopyFolder = Path.GetDirectoryName(OptCopyFiles.Current)
 
-                            File.Copy(mods3ao.Current, EAWFullPath & modcxo.Substring(modcxo.LastIndexOf("Data")) & "\" & Path.GetFileName(mods3ao.Current), True)
+                            File.Copy(OptCopyFiles.Current, EAWFullPath & OptCopyFolder.Substring(OptCopyFolder.LastIndexOf("Data")) & "\" & Path.GetFileName(OptCopyFiles.Current), True)
                             frmMain.FMain.prgsBar.PerformStep()
 
-                            Console.WriteLine(EAWFullPath & modcxo.Substring(modcxo.LastIndexOf("Data")) & "\" & Path.GetFileName(mods3ao.Current))
+                            Console.WriteLine(EAWFullPath & OptCopyFolder.Substring(OptCopyFolder.LastIndexOf("Data")) & "\" & Path.GetFileName(OptCopyFiles.Current))
                             Console.WriteLine("File Copied!")
-                            frmMain.FMain.UpdateLog(EAWFullPath & modcxo.Substring(modcxo.LastIndexOf("Data")) & "\" & Path.GetFileName(mods3ao.Current) & " - Copy Sucessfull!")
+                            frmMain.FMain.UpdateLog(EAWFullPath & OptCopyFolder.Substring(OptCopyFolder.LastIndexOf("Data")) & "\" & Path.GetFileName(OptCopyFiles.Current) & " - Copy Sucessfull!")
                         Loop
 
                     Else
@@ -367,7 +366,7 @@ modstart:
                     frmMain.FMain.UpdateLog("Mod Option is an Empty Placeholder! Skipping...")
                 End If
             End If
-            frmMain.FMain.UpdateLog(ModsName(mod2) & " - Sucessfully Activated!")
+            frmMain.FMain.UpdateLog(ModsName(ModIndex) & " - Sucessfully Activated!")
             modfiles.Clear()
             Modfolders.Clear()
             Modcontents.Clear()
@@ -386,7 +385,7 @@ NoDirect:
             ' Without a base Data folder the mod depends entirely on its option. A missing option
             ' folder or a placeholder marks it inactive and resets progress to 0.
             Console.WriteLine("DATA Dosn't Exist")
-            frmMain.FMain.UpdateLog(ModsName(mod2) & " - Doesn't Have a Data Directory, Checking For Mod Options...")
+            frmMain.FMain.UpdateLog(ModsName(ModIndex) & " - Doesn't Have a Data Directory, Checking For Mod Options...")
             If ModHasOpts = True Then
                 modfiles.Clear()
                 Modfolders.Clear()
@@ -399,12 +398,11 @@ NoDirect:
                 frmMain.FMain.UpdateLog("Proceeding to Activate Mod Option Selected By User....")
                 Dim curmodopt As String = ModOptFolder(ModOptPickNum)
 
-                ModsActiveOpt(mod2) = ModOptPickNum
+                ModsActiveOpt(ModIndex) = ModOptPickNum
 
                 If curmodopt <> "N/A" Then
                     Console.WriteLine(CurrModPath + curmodopt + "Data")
-                    Dim curmodoptx As Boolean = Directory.Exists(CurrModPath + curmodopt + "Data")
-                    Console.WriteLine(curmodoptx.ToString)
+                    Console.WriteLine(Directory.Exists(CurrModPath + curmodopt + "Data").ToString)
                     If Directory.Exists(CurrModPath + curmodopt + "Data") = True Then
                         Modfolders.Add(CurrModPath & curmodopt & "Data")
                         For Each foldero As String In Directory.GetDirectories(CurrModPath & curmodopt & "Data\")
@@ -415,54 +413,54 @@ NoDirect:
                         GetDirectories()
                         frmMain.FMain.prgsBar.PerformStep()
 
-                        Dim mods1o As IEnumerator = Modfolders.GetEnumerator()
+                        Dim OptFolders As IEnumerator = Modfolders.GetEnumerator()
 
-                        Do While mods1o.MoveNext()
-                            Console.WriteLine(mods1o.Current)
+                        Do While OptFolders.MoveNext()
+                            Console.WriteLine(OptFolders.Current)
 
-                            For Each modfo As String In Directory.GetFiles(mods1o.Current & "\")
+                            For Each modfo As String In Directory.GetFiles(OptFolders.Current & "\")
                                 Modcontents.Add(modfo)
                                 frmMain.FMain.UpdateLog(Path.GetFileName(modfo) & " - File Found!")
                             Next
                         Loop
                         frmMain.FMain.prgsBar.PerformStep()
 
-                        Dim mods2o As IEnumerator = Modcontents.GetEnumerator()
-                        Do While mods2o.MoveNext()
-                            Console.WriteLine(mods2o.Current)
+                        Dim OptContents As IEnumerator = Modcontents.GetEnumerator()
+                        Do While OptContents.MoveNext()
+                            Console.WriteLine(OptContents.Current)
                         Loop
 
-                        Dim mods3o As IEnumerator = Modfolders.GetEnumerator()
+                        Dim OptDirs As IEnumerator = Modfolders.GetEnumerator()
 
-                        Do While mods3o.MoveNext()
+                        Do While OptDirs.MoveNext()
 
-                            Dim modcz As String = mods3o.Current
-                            Console.WriteLine(modcz)
-                            If Directory.Exists(EAWFullPath & modcz.Substring(modcz.LastIndexOf("Data")) & "\") = False Then
-                                Directory.CreateDirectory(EAWFullPath & modcz.Substring(modcz.LastIndexOf("Data")) & "\")
+                            Dim ModFolder As String = OptDirs.Current
+                            Console.WriteLine(ModFolder)
+                            If Directory.Exists(EAWFullPath & ModFolder.Substring(ModFolder.LastIndexOf("Data")) & "\") = False Then
+                                Directory.CreateDirectory(EAWFullPath & ModFolder.Substring(ModFolder.LastIndexOf("Data")) & "\")
                             End If
                         Loop
 
                         If OtherModsActive = False Then
                             frmMain.FMain.UpdateLog("Proceeding with Backup Operation....")
 
-                            Dim mods1ao As IEnumerator = Modfolders.GetEnumerator()
+                            Dim OptBackupFolders As IEnumerator = Modfolders.GetEnumerator()
 
-                            Do While mods1ao.MoveNext()
-                                Dim mods2ao As IEnumerator = Directory.GetFiles(mods1ao.Current & "\").GetEnumerator()
+                            Do While OptBackupFolders.MoveNext()
+                                Dim OptBackupFiles As IEnumerator = Directory.GetFiles(OptBackupFolders.Current & "\").GetEnumerator()
 
-                                Dim modcyyyo As String = mods1ao.Current
+                                Dim OptBackupFolder As String = OptBackupFolders.Current
 
-                                Do While mods2ao.MoveNext()
-                                    Console.WriteLine(EAWFullPath & modcyyyo.Substring(modcyyyo.LastIndexOf("Data")) & "\")
-                                    If File.Exists(EAWFullPath & modcyyyo.Substring(modcyyyo.LastIndexOf("Data")) & "\" & Path.GetFileName(mods2ao.Current)) = True Then
+                                Do While OptBackupFiles.MoveNext()
+                                    Console.WriteLine(EAWFullPath & OptBackupFolder.Substring(OptBackupFolder.LastIndexOf("Data")) & "\")
+                                    If File.Exists(EAWFullPath & OptBackupFolder.Substring(OptBackupFolder.LastIndexOf("Data")) & "\" & Path.GetFileName(OptBackupFiles.Current)) = True Then
                                         Console.WriteLine("File Exists!")
-                                        If File.Exists(EAWFullPath & modcyyyo.Substring(modcyyyo.LastIndexOf("Data")) & "\" & Path.GetFileName(mods2ao.Current) & ".eawmm") = True Then
+                                        If File.Exists(EAWFullPath & OptBackupFolder.Substring(OptBackupFolder.LastIndexOf("Data")) & "\" & Path.GetFileName(OptBackupFiles.Current) & ".eawmm") = True Then
                                             Console.WriteLine("Backup Exists, no need for another!!")
                                         Else
                                             Console.WriteLine("No Backup exists, so make it one!!!")
-                                            Rename(EAWFullPath & modcyyyo.Substring(modcyyyo.LastIndexOf("Data")) & "\" & Path.GetFileName(mods2ao.Current), EAWFullPath & modcyyyo.Substring(modcyyyo.LastIndexOf("Data")) & "\" & Path.GetFileName(mods2ao.Current) & ".eawmm")
-                                            frmMain.FMain.UpdateLog(Path.GetFileName(mods2ao.Current) & ".eawmm - Backup Created!")
+                                            Rename(EAWFullPath & OptBackupFolder.Substring(OptBackupFolder.LastIndexOf("Data")) & "\" & Path.GetFileName(OptBackupFiles.Current), EAWFullPath & OptBackupFolder.Substring(OptBackupFolder.LastIndexOf("Data")) & "\" & Path.GetFileName(OptBackupFiles.Current) & ".eawmm")
+                                            frmMain.FMain.UpdateLog(Path.GetFileName(OptBackupFiles.Current) & ".eawmm - Backup Created!")
                                         End If
                                     Else
                                         Console.WriteLine("File Dosn't Exist!")
@@ -475,22 +473,22 @@ NoDirect:
                         frmMain.FMain.UpdateLog("Copying Mod Files to Empire At War Directory...")
 
                         'copy files to GameData
-                        Dim mods3ao As IEnumerator = Modcontents.GetEnumerator()
+                        Dim OptCopyFiles As IEnumerator = Modcontents.GetEnumerator()
 
-                        Dim modcxo As String
+                        Dim OptCopyFolder As String
 
-                        Do While mods3ao.MoveNext()
-                            modcxo = Path.GetDirectoryName(mods3ao.Current)
+                        Do While OptCopyFiles.MoveNext()
+                            OptCopyFolder = Path.GetDirectoryName(OptCopyFiles.Current)
 
-                            File.Copy(mods3ao.Current, EAWFullPath & modcxo.Substring(modcxo.LastIndexOf("Data")) & "\" & Path.GetFileName(mods3ao.Current), True)
+                            File.Copy(OptCopyFiles.Current, EAWFullPath & OptCopyFolder.Substring(OptCopyFolder.LastIndexOf("Data")) & "\" & Path.GetFileName(OptCopyFiles.Current), True)
                             frmMain.FMain.prgsBar.PerformStep()
 
-                            Console.WriteLine(EAWFullPath & modcxo.Substring(modcxo.LastIndexOf("Data")) & "\" & Path.GetFileName(mods3ao.Current))
+                            Console.WriteLine(EAWFullPath & OptCopyFolder.Substring(OptCopyFolder.LastIndexOf("Data")) & "\" & Path.GetFileName(OptCopyFiles.Current))
                             Console.WriteLine("File Copied!")
-                            frmMain.FMain.UpdateLog(EAWFullPath & modcxo.Substring(modcxo.LastIndexOf("Data")) & "\" & Path.GetFileName(mods3ao.Current) & " - Copy Sucessfull!")
+                            frmMain.FMain.UpdateLog(EAWFullPath & OptCopyFolder.Substring(OptCopyFolder.LastIndexOf("Data")) & "\" & Path.GetFileName(OptCopyFiles.Current) & " - Copy Sucessfull!")
                         Loop
 
-                        frmMain.FMain.UpdateLog(ModsName(mod2) & " - Sucessfully Activated!")
+                        frmMain.FMain.UpdateLog(ModsName(ModIndex) & " - Sucessfully Activated!")
 
                         modfiles.Clear()
                         Modfolders.Clear()
@@ -521,7 +519,7 @@ NoDirect:
                         Modcontents.TrimToSize()
                         ModOpts.TrimToSize()
                         ModOptFolder.TrimToSize()
-                        ModsActive(mod2) = False
+                        ModsActive(ModIndex) = False
 
                         frmMain.FMain.prgsBar.Value = 0
                         GoTo FinAct
@@ -540,7 +538,7 @@ NoDirect:
                     Modcontents.TrimToSize()
                     ModOpts.TrimToSize()
                     ModOptFolder.TrimToSize()
-                    ModsActive(mod2) = False
+                    ModsActive(ModIndex) = False
 
                     frmMain.FMain.prgsBar.Value = 0
                     GoTo FinAct
@@ -549,7 +547,7 @@ NoDirect:
                 ' With no Data folder and no options nothing is copied, so the mod is marked
                 ' inactive again.
                 frmMain.FMain.UpdateLog("Mod Activation Failed! Mod Skipped!")
-                ModsActive(mod2) = False
+                ModsActive(ModIndex) = False
                 GoTo FinAct
             End If
         End If

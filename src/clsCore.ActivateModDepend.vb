@@ -23,42 +23,41 @@ Partial Public Class clsCore
         Dim SubDependFS As FileStream = New FileStream(appDir & "\mods" & If(ModsCata.Item(ModIndex) = "N/A", "\", CataFolders(CataNames.IndexOf(ModsCata.Item(ModIndex))) & If(ModsinSubCata.Item(ModIndex) = "N/A", "", CataFolders(CataNames.IndexOf(ModsinSubCata.Item(ModIndex))))) & ModsFileName.Item(ModIndex), FileMode.Open, FileAccess.Read)
         Dim SubDependSR As StreamReader = New StreamReader(SubDependFS)
         SubDependSR.BaseStream.Seek(0, SeekOrigin.Begin)
-        Dim fontcont As String = SubDependSR.ReadToEnd
-        Dim ModPathtemp As String, locationb, locationc As Double, ModPath As String
+        Dim WholeFile As String = SubDependSR.ReadToEnd
+        Dim strLoc, endLoc As Double, ModPath As String
         ' The text between the tags is taken by fixed offsets. The start skips the 6 characters of
         ' "[PATH]" plus 2 more, and the end drops the 2 characters before "[/PATH]". This assumes
         ' the value sits on its own line with CRLF on both sides. Example: "[PATH]" at 0, then
         ' CRLF, "Foo\", CRLF, "[/PATH]" at 14 gives start 8, end 12, and the value "Foo\".
-        locationb = fontcont.IndexOf("[PATH]")
-        locationb = locationb + 8
-        Console.WriteLine(locationb.ToString)
-        locationc = fontcont.IndexOf("[/PATH]")
-        locationc = locationc - 2
-        Console.WriteLine(locationc.ToString)
-        ModPathtemp = fontcont.Substring(locationb, (locationc - locationb))
-        Console.WriteLine(ModPathtemp)
+        strLoc = WholeFile.IndexOf("[PATH]")
+        strLoc = strLoc + 8
+        Console.WriteLine(strLoc.ToString)
+        endLoc = WholeFile.IndexOf("[/PATH]")
+        endLoc = endLoc - 2
+        Console.WriteLine(endLoc.ToString)
         ' ModPath has "Data\" and option folders appended straight onto it further down, so the
         ' [PATH] value must end with a backslash.
-        ModPath = ModPathtemp
+        ModPath = WholeFile.Substring(strLoc, (endLoc - strLoc))
+        Console.WriteLine(ModPath)
         SubDependSR.Close()
         SubDependFS.Close()
-        ' ModsActive and ModsName are walked in step by the counter x, which relies on the two
+        ' ModsActive and ModsName are walked in step by the counter ModPos, which relies on the two
         ' lists being index-aligned. This runs before this mod is marked active further down, so
         ' the mod only counts itself if it was already active.
         Dim ModsCurrentAct As System.Collections.IEnumerator = ModsActive.GetEnumerator
-        Dim x, temp8 As Double
+        Dim ModPos, ActiveCount As Double
         Dim ActiveMods As String = ""
         While ModsCurrentAct.MoveNext
             If ModsCurrentAct.Current = True Then
-                temp8 = temp8 + 1
-                ActiveMods = ActiveMods & vbCrLf & ModsName.Item(x)
+                ActiveCount = ActiveCount + 1
+                ActiveMods = ActiveMods & vbCrLf & ModsName.Item(ModPos)
             End If
-            x = x + 1
+            ModPos = ModPos + 1
         End While
-        Console.WriteLine(temp8.ToString)
+        Console.WriteLine(ActiveCount.ToString)
         ' OtherModsActive is used later as well: backups are only made when it is False. While
         ' another mod is active, game files are overwritten without a .eawmm copy.
-        If temp8 >= 1 Then
+        If ActiveCount >= 1 Then
             OtherModsActive = True
         Else
             OtherModsActive = False
@@ -101,9 +100,8 @@ Partial Public Class clsCore
             End If
         End If
         If System.IO.Directory.Exists(ModPath) = False Then
-            Dim DPathErrMsg As String = "Path Does Not Exist"
             frmMain.FMain.UpdateLog("!!!ERROR!!! - Activaing Mod Sub-Dependent Failed! Mod Directory Not Found! - See Error Window!")
-            checkme.Errorhandle(DPathErrMsg, 65, 16, True)
+            checkme.Errorhandle("Path Does Not Exist", 65, 16, True)
             Exit Sub
         Else
             Console.WriteLine(ModPath)
@@ -140,10 +138,7 @@ Partial Public Class clsCore
                     ' The part of the path from the last "Data" onward is used as the path
                     ' relative to GameData. Example: "C:\App\mods\Cat\MyMod\Data\Art" gives
                     ' "Data\Art".
-                    Dim removedata As Integer = MfolderArray.LastIndexOf("Data")
-                    Dim remdata As String
-                    remdata = MfolderArray.Substring(removedata)
-                    frmMain.FMain.UpdateLog(remdata & " - Directory Found!")
+                    frmMain.FMain.UpdateLog(MfolderArray.Substring(MfolderArray.LastIndexOf("Data")) & " - Directory Found!")
                 Next
                 GetDirectories()
                 frmMain.FMain.prgsBar.PerformStep()
@@ -243,10 +238,7 @@ Partial Public Class clsCore
                             Dim MfolderArrayB As String
                             For Each MfolderArrayB In Directory.GetDirectories(ModPath & ModPickPath & "Data\")
                                 Modfolders.Add(MfolderArrayB)
-                                Dim removedata As Integer = MfolderArrayB.LastIndexOf("Data")
-                                Dim remdata As String
-                                remdata = MfolderArrayB.Substring(removedata)
-                                frmMain.FMain.UpdateLog(remdata & " - Directory Found!")
+                                frmMain.FMain.UpdateLog(MfolderArrayB.Substring(MfolderArrayB.LastIndexOf("Data")) & " - Directory Found!")
                             Next
                             GetDirectories()
                             frmMain.FMain.prgsBar.PerformStep()
@@ -361,17 +353,13 @@ Partial Public Class clsCore
                     ModsActiveOpt.Item(ModIndex) = ModOptPickNum
                     If ModPickPath <> "N/A" Then
                         Console.WriteLine(ModPath & ModPickPath & "Data")
-                        Dim testdummy As Boolean = System.IO.Directory.Exists(ModPath & ModPickPath & "Data")
-                        Console.WriteLine(testdummy.ToString)
+                        Console.WriteLine(System.IO.Directory.Exists(ModPath & ModPickPath & "Data").ToString)
                         If System.IO.Directory.Exists(ModPath & ModPickPath & "Data") Then
                             Modfolders.Add(ModPath & ModPickPath & "Data")
                             Dim MfolderArrayC As String
                             For Each MfolderArrayC In Directory.GetDirectories(ModPath & ModPickPath & "Data\")
                                 Modfolders.Add(MfolderArrayC)
-                                Dim removedata As Integer = MfolderArrayC.LastIndexOf("Data")
-                                Dim remdata As String
-                                remdata = MfolderArrayC.Substring(removedata)
-                                frmMain.FMain.UpdateLog(remdata & " - Directory Found!")
+                                frmMain.FMain.UpdateLog(MfolderArrayC.Substring(MfolderArrayC.LastIndexOf("Data")) & " - Directory Found!")
                             Next
                             GetDirectories()
                             frmMain.FMain.prgsBar.PerformStep()

@@ -15,54 +15,53 @@ Partial Public Class clsCore
     ''' each.
     ''' </summary>
     Public Sub DeactiveMod(ByVal modselected)
-        Dim selectechk As Double = modselected
-        Dim res As IEnumerator = ModsActive.GetEnumerator
-        Dim fixme As String = ""
-        Dim ModPreset As Double = 0
-        Dim CheckOtherMods As Double = 0
+        Dim ModIndex As Double = modselected
+        Dim ListEnum As IEnumerator = ModsActive.GetEnumerator
+        Dim ActiveMods As String = ""
+        Dim ModPos As Double = 0
+        Dim ActiveCount As Double = 0
         ' The mod being deactivated is still marked True here, because it is only cleared further
         ' down. That is why the test below is "> 1" and not "> 0".
-        While res.MoveNext
-            If res.Current = True Then
-                CheckOtherMods = CheckOtherMods + 1
-                fixme = fixme + vbCrLf + ModsName(ModPreset)
+        While ListEnum.MoveNext
+            If ListEnum.Current = True Then
+                ActiveCount = ActiveCount + 1
+                ActiveMods = ActiveMods + vbCrLf + ModsName(ModPos)
             End If
-            ModPreset = ModPreset + 1
+            ModPos = ModPos + 1
         End While
-        Console.WriteLine(CheckOtherMods.ToString)
+        Console.WriteLine(ActiveCount.ToString)
         ' OtherModsActive decides whether ".eawmm" backups get restored. Originals come back only
         ' when this was the sole active mod.
-        If CheckOtherMods > 1 Then
+        If ActiveCount > 1 Then
             OtherModsActive = True
         Else
             OtherModsActive = False
         End If
-        CheckModOptions(selectechk)
+        CheckModOptions(ModIndex)
         ' CurrModPath is prefixed in place, so it must hold only the mod's own folder when this
         ' runs. It is reset to "" on the normal exits below so the next call starts clean.
-        If ModsCata(selectechk) = "N/A" Then
+        If ModsCata(ModIndex) = "N/A" Then
             CurrModPath = appDir & "\mods\" & CurrModPath
         Else
-            If ModsinSubCata(selectechk) = "N/A" Then
+            If ModsinSubCata(ModIndex) = "N/A" Then
                 ' CataFolders entries go straight between "\mods" and CurrModPath, so they must
                 ' start and end with a separator. A category name missing from CataNames gives
                 ' index -1 and the lookup throws.
-                CurrModPath = appDir + "\mods" + CataFolders(CataNames.IndexOf(ModsCata(selectechk))) + CurrModPath
+                CurrModPath = appDir + "\mods" + CataFolders(CataNames.IndexOf(ModsCata(ModIndex))) + CurrModPath
             Else
                 ' The main category folder comes first, then the sub-category folder. Both are
                 ' looked up by name in the same CataNames and CataFolders lists.
-                CurrModPath = appDir + "\mods" + CataFolders(CataNames.IndexOf(ModsCata(selectechk))) + CataFolders(CataNames.IndexOf(ModsinSubCata(selectechk))) + CurrModPath
+                CurrModPath = appDir + "\mods" + CataFolders(CataNames.IndexOf(ModsCata(ModIndex))) + CataFolders(CataNames.IndexOf(ModsinSubCata(ModIndex))) + CurrModPath
             End If
         End If
         Console.WriteLine(CurrModPath)
         ' Returning here leaves ModsActive unchanged, so the mod is still recorded as active.
         If Not System.IO.Directory.Exists(CurrModPath) Then
-            Dim errstr As String = "Path Does Not Exist"
             frmMain.FMain.UpdateLog("!!!ERROR!!! - Activaing Mod Failed! Mod Directory Not Found! - See Error Window!")
-            checkme.Errorhandle(errstr, 65, 16, True)
+            checkme.Errorhandle("Path Does Not Exist", 65, 16, True)
             Exit Sub
         Else
-            If ModsEAWVer(selectechk) = "DEMO" Then
+            If ModsEAWVer(ModIndex) = "DEMO" Then
                 EAWFullPath = EAWDPath
                 formatDir()
                 Console.WriteLine(EAWFullPath)
@@ -84,20 +83,20 @@ Partial Public Class clsCore
             End If
             ' The mod is marked inactive before any file work. The failure exits in the no-Data
             ' branch set it back to True.
-            ModsActive(selectechk) = False
-            Dim com As IEnumerator
+            ModsActive(ModIndex) = False
+            Dim ContentsEnum As IEnumerator
             Dim files As IEnumerator
             Dim contents As IEnumerator
             Dim restor As IEnumerator
-            Dim maveF As String
-            Dim maveC As String
-            Dim maveFo As String
+            Dim RestoreFolder As String
+            Dim DeleteFolder As String
+            Dim curmodopt As String
             Dim direct As String
-            Dim mavev As String
+            Dim modf As String
             ' CurrModPath must end with a separator, because "Data\" is appended with no separator
             ' of its own.
             If Directory.Exists(CurrModPath & "Data\") Then
-                frmMain.FMain.UpdateLog(ModsName(selectechk) + " - Has a Data Directory, Proceeding with De-activation...")
+                frmMain.FMain.UpdateLog(ModsName(ModIndex) + " - Has a Data Directory, Proceeding with De-activation...")
                 ' The Data folder and its direct subfolders are listed here, then GetDirectories
                 ' runs. All files from all listed folders go into one flat list, Modcontents.
                 Modfolders.Add(CurrModPath & "Data")
@@ -107,35 +106,35 @@ Partial Public Class clsCore
                 Next
                 GetDirectories()
                 frmMain.FMain.prgsBar.PerformStep()
-                res = Modfolders.GetEnumerator()
-                While res.MoveNext
-                    System.Console.WriteLine(res.Current)
-                    For Each mavev In System.IO.Directory.GetFiles(res.Current + "\")
-                        Modcontents.Add(mavev)
-                        frmMain.FMain.UpdateLog(System.IO.Path.GetFileName(mavev) & " - File Found!")
+                ListEnum = Modfolders.GetEnumerator()
+                While ListEnum.MoveNext
+                    System.Console.WriteLine(ListEnum.Current)
+                    For Each modf In System.IO.Directory.GetFiles(ListEnum.Current + "\")
+                        Modcontents.Add(modf)
+                        frmMain.FMain.UpdateLog(System.IO.Path.GetFileName(modf) & " - File Found!")
                     Next
                 End While
                 frmMain.FMain.prgsBar.PerformStep()
-                com = Modcontents.GetEnumerator()
-                While com.MoveNext
-                    System.Console.WriteLine(com.Current)
+                ContentsEnum = Modcontents.GetEnumerator()
+                While ContentsEnum.MoveNext
+                    System.Console.WriteLine(ContentsEnum.Current)
                 End While
                 ' Every folder is paired with its own files, so a game file is deleted only from
                 ' the mapped folder that the mod's file of that name came from.
-                res = Modfolders.GetEnumerator
-                While res.MoveNext
-                    contents = System.IO.Directory.GetFiles(res.Current + "\").GetEnumerator
-                    maveC = res.Current
+                ListEnum = Modfolders.GetEnumerator
+                While ListEnum.MoveNext
+                    contents = System.IO.Directory.GetFiles(ListEnum.Current + "\").GetEnumerator
+                    DeleteFolder = ListEnum.Current
                     While contents.MoveNext
                         ' The game folder is taken from the last "Data" in the mod path onward.
                         ' For example, "...\mods\X\Data\Art" maps to EAWFullPath & "Data\Art\".
                         ' LastIndexOf is case-sensitive and uses the last match, so a folder whose
                         ' name ends in "Data" maps from that point.
-                        System.Console.WriteLine(EAWFullPath & maveC.Substring(maveC.LastIndexOf("Data")) & "\")
-                        If File.Exists(EAWFullPath & maveC.Substring(maveC.LastIndexOf("Data")) & "\" & System.IO.Path.GetFileName(contents.Current)) Then
+                        System.Console.WriteLine(EAWFullPath & DeleteFolder.Substring(DeleteFolder.LastIndexOf("Data")) & "\")
+                        If File.Exists(EAWFullPath & DeleteFolder.Substring(DeleteFolder.LastIndexOf("Data")) & "\" & System.IO.Path.GetFileName(contents.Current)) Then
                             System.Console.WriteLine("File Exists! DELETE IT!")
-                            System.IO.File.Delete(EAWFullPath & maveC.Substring(maveC.LastIndexOf("Data")) & "\" & System.IO.Path.GetFileName(contents.Current))
-                            frmMain.FMain.UpdateLog(EAWFullPath & maveC.Substring(maveC.LastIndexOf("Data")) & "\" & System.IO.Path.GetFileName(contents.Current) & " - File Deleted Sucesfully!")
+                            System.IO.File.Delete(EAWFullPath & DeleteFolder.Substring(DeleteFolder.LastIndexOf("Data")) & "\" & System.IO.Path.GetFileName(contents.Current))
+                            frmMain.FMain.UpdateLog(EAWFullPath & DeleteFolder.Substring(DeleteFolder.LastIndexOf("Data")) & "\" & System.IO.Path.GetFileName(contents.Current) & " - File Deleted Sucesfully!")
                         Else
                             System.Console.WriteLine("File Dosn't Exist!")
                         End If
@@ -147,16 +146,16 @@ Partial Public Class clsCore
                 ' Deleting runs first so the restore target name is free. The original was kept as
                 ' name & ".eawmm", and Rename moves it back.
                 If OtherModsActive = False Then
-                    res = Modfolders.GetEnumerator
-                    While res.MoveNext
-                        files = System.IO.Directory.GetFiles(res.Current + "\").GetEnumerator
-                        maveF = res.Current
+                    ListEnum = Modfolders.GetEnumerator
+                    While ListEnum.MoveNext
+                        files = System.IO.Directory.GetFiles(ListEnum.Current + "\").GetEnumerator
+                        RestoreFolder = ListEnum.Current
                         While files.MoveNext
-                            System.Console.WriteLine(EAWFullPath & maveF.Substring(maveF.LastIndexOf("Data")) & "\")
-                            If File.Exists(EAWFullPath & maveF.Substring(maveF.LastIndexOf("Data")) & "\" & System.IO.Path.GetFileName(files.Current) & ".eawmm") Then
+                            System.Console.WriteLine(EAWFullPath & RestoreFolder.Substring(RestoreFolder.LastIndexOf("Data")) & "\")
+                            If File.Exists(EAWFullPath & RestoreFolder.Substring(RestoreFolder.LastIndexOf("Data")) & "\" & System.IO.Path.GetFileName(files.Current) & ".eawmm") Then
                                 System.Console.WriteLine("Backup Exists!!")
-                                Rename(EAWFullPath & maveF.Substring(maveF.LastIndexOf("Data")) & "\" & System.IO.Path.GetFileName(files.Current) & ".eawmm", EAWFullPath & maveF.Substring(maveF.LastIndexOf("Data")) & "\" & System.IO.Path.GetFileName(files.Current))
-                                frmMain.FMain.UpdateLog(EAWFullPath & maveF.Substring(maveF.LastIndexOf("Data")) & "\" & System.IO.Path.GetFileName(files.Current) & " - Backup Restored!")
+                                Rename(EAWFullPath & RestoreFolder.Substring(RestoreFolder.LastIndexOf("Data")) & "\" & System.IO.Path.GetFileName(files.Current) & ".eawmm", EAWFullPath & RestoreFolder.Substring(RestoreFolder.LastIndexOf("Data")) & "\" & System.IO.Path.GetFileName(files.Current))
+                                frmMain.FMain.UpdateLog(EAWFullPath & RestoreFolder.Substring(RestoreFolder.LastIndexOf("Data")) & "\" & System.IO.Path.GetFileName(files.Current) & " - Backup Restored!")
                             Else
                                 System.Console.WriteLine("No Backup Exists!!")
                             End If
@@ -176,44 +175,44 @@ Partial Public Class clsCore
                     frmMain.FMain.UpdateLog("Proceeding to De-activate Mod Option Selected By User....")
                     ' ModsActiveOpt holds an index into ModOptFolder. If it is -1, which is the
                     ' "no option" value set below, this lookup throws.
-                    maveFo = ModOptFolder(ModsActiveOpt(selectechk))
-                    Console.WriteLine(ModsActiveOpt(selectechk).ToString)
-                    ModsActiveOpt(selectechk) = -1
+                    curmodopt = ModOptFolder(ModsActiveOpt(ModIndex))
+                    Console.WriteLine(ModsActiveOpt(ModIndex).ToString)
+                    ModsActiveOpt(ModIndex) = -1
                     ' An option folder of "N/A" marks an empty placeholder option with no files.
-                    If maveFo <> "N/A" Then
-                        ' maveFo is joined to CurrModPath and "Data" with no separators added, so
+                    If curmodopt <> "N/A" Then
+                        ' curmodopt is joined to CurrModPath and "Data" with no separators added, so
                         ' it must end with one.
-                        If Directory.Exists(CurrModPath & maveFo & "Data") Then
-                            Modfolders.Add(CurrModPath & maveFo & "Data")
-                            For Each direct In System.IO.Directory.GetDirectories(CurrModPath & maveFo & "Data\")
+                        If Directory.Exists(CurrModPath & curmodopt & "Data") Then
+                            Modfolders.Add(CurrModPath & curmodopt & "Data")
+                            For Each direct In System.IO.Directory.GetDirectories(CurrModPath & curmodopt & "Data\")
                                 Modfolders.Add(direct)
                                 frmMain.FMain.UpdateLog(direct.Substring(direct.LastIndexOf("Data")) & " - Directory Found!")
                             Next
                             GetDirectories()
                             frmMain.FMain.prgsBar.PerformStep()
-                            res = Modfolders.GetEnumerator()
-                            While res.MoveNext
-                                System.Console.WriteLine(res.Current)
-                                For Each mavev In System.IO.Directory.GetFiles(res.Current + "\")
-                                    Modcontents.Add(mavev)
-                                    frmMain.FMain.UpdateLog(System.IO.Path.GetFileName(mavev) & " - File Found!")
+                            ListEnum = Modfolders.GetEnumerator()
+                            While ListEnum.MoveNext
+                                System.Console.WriteLine(ListEnum.Current)
+                                For Each modf In System.IO.Directory.GetFiles(ListEnum.Current + "\")
+                                    Modcontents.Add(modf)
+                                    frmMain.FMain.UpdateLog(System.IO.Path.GetFileName(modf) & " - File Found!")
                                 Next
                             End While
                             frmMain.FMain.prgsBar.PerformStep()
-                            com = Modcontents.GetEnumerator()
-                            While com.MoveNext
-                                System.Console.WriteLine(com.Current)
+                            ContentsEnum = Modcontents.GetEnumerator()
+                            While ContentsEnum.MoveNext
+                                System.Console.WriteLine(ContentsEnum.Current)
                             End While
-                            res = Modfolders.GetEnumerator
-                            While res.MoveNext
-                                contents = System.IO.Directory.GetFiles(res.Current + "\").GetEnumerator
-                                maveC = res.Current
+                            ListEnum = Modfolders.GetEnumerator
+                            While ListEnum.MoveNext
+                                contents = System.IO.Directory.GetFiles(ListEnum.Current + "\").GetEnumerator
+                                DeleteFolder = ListEnum.Current
                                 While contents.MoveNext
-                                    System.Console.WriteLine(EAWFullPath & maveC.Substring(maveC.LastIndexOf("Data")) & "\")
-                                    If File.Exists(EAWFullPath & maveC.Substring(maveC.LastIndexOf("Data")) & "\" & System.IO.Path.GetFileName(contents.Current)) Then
+                                    System.Console.WriteLine(EAWFullPath & DeleteFolder.Substring(DeleteFolder.LastIndexOf("Data")) & "\")
+                                    If File.Exists(EAWFullPath & DeleteFolder.Substring(DeleteFolder.LastIndexOf("Data")) & "\" & System.IO.Path.GetFileName(contents.Current)) Then
                                         System.Console.WriteLine("File Exists! DELETE IT!")
-                                        System.IO.File.Delete(EAWFullPath & maveC.Substring(maveC.LastIndexOf("Data")) & "\" & System.IO.Path.GetFileName(contents.Current))
-                                        frmMain.FMain.UpdateLog(EAWFullPath & maveC.Substring(maveC.LastIndexOf("Data")) & "\" & System.IO.Path.GetFileName(contents.Current) & " - File Deleted Sucesfully!")
+                                        System.IO.File.Delete(EAWFullPath & DeleteFolder.Substring(DeleteFolder.LastIndexOf("Data")) & "\" & System.IO.Path.GetFileName(contents.Current))
+                                        frmMain.FMain.UpdateLog(EAWFullPath & DeleteFolder.Substring(DeleteFolder.LastIndexOf("Data")) & "\" & System.IO.Path.GetFileName(contents.Current) & " - File Deleted Sucesfully!")
                                     Else
                                         System.Console.WriteLine("File Dosn't Exist!")
                                     End If
@@ -221,16 +220,16 @@ Partial Public Class clsCore
                                 End While
                             End While
                             If OtherModsActive = False Then
-                                res = Modfolders.GetEnumerator
-                                While res.MoveNext
-                                    restor = System.IO.Directory.GetFiles(res.Current + "\").GetEnumerator
-                                    maveF = res.Current
+                                ListEnum = Modfolders.GetEnumerator
+                                While ListEnum.MoveNext
+                                    restor = System.IO.Directory.GetFiles(ListEnum.Current + "\").GetEnumerator
+                                    RestoreFolder = ListEnum.Current
                                     While restor.MoveNext
-                                        System.Console.WriteLine(EAWFullPath & maveF.Substring(maveF.LastIndexOf("Data")) & "\")
-                                        If File.Exists(EAWFullPath & maveF.Substring(maveF.LastIndexOf("Data")) & "\" & System.IO.Path.GetFileName(restor.Current) & ".eawmm") Then
+                                        System.Console.WriteLine(EAWFullPath & RestoreFolder.Substring(RestoreFolder.LastIndexOf("Data")) & "\")
+                                        If File.Exists(EAWFullPath & RestoreFolder.Substring(RestoreFolder.LastIndexOf("Data")) & "\" & System.IO.Path.GetFileName(restor.Current) & ".eawmm") Then
                                             System.Console.WriteLine("Backup Exists!!")
-                                            Rename(EAWFullPath & maveF.Substring(maveF.LastIndexOf("Data")) & "\" & System.IO.Path.GetFileName(restor.Current) & ".eawmm", EAWFullPath & maveF.Substring(maveF.LastIndexOf("Data")) & "\" & System.IO.Path.GetFileName(restor.Current))
-                                            frmMain.FMain.UpdateLog(EAWFullPath & maveF.Substring(maveF.LastIndexOf("Data")) & "\" & System.IO.Path.GetFileName(restor.Current) & " - Backup Restored!")
+                                            Rename(EAWFullPath & RestoreFolder.Substring(RestoreFolder.LastIndexOf("Data")) & "\" & System.IO.Path.GetFileName(restor.Current) & ".eawmm", EAWFullPath & RestoreFolder.Substring(RestoreFolder.LastIndexOf("Data")) & "\" & System.IO.Path.GetFileName(restor.Current))
+                                            frmMain.FMain.UpdateLog(EAWFullPath & RestoreFolder.Substring(RestoreFolder.LastIndexOf("Data")) & "\" & System.IO.Path.GetFileName(restor.Current) & " - Backup Restored!")
                                         Else
                                             System.Console.WriteLine("No Backup Exists!!")
                                         End If
@@ -264,7 +263,7 @@ Partial Public Class clsCore
                 End If
                 ' ModOpts and ModOptFolder are cleared too, so one mod's options are never reused
                 ' for the next mod.
-                frmMain.FMain.UpdateLog(ModsName(selectechk) + " - Sucessfully De-activated!")
+                frmMain.FMain.UpdateLog(ModsName(ModIndex) + " - Sucessfully De-activated!")
                 modfiles.Clear()
                 Modfolders.Clear()
                 Modcontents.Clear()
@@ -278,7 +277,7 @@ Partial Public Class clsCore
                 CurrModPath = ""
                 frmMain.FMain.prgsBar.Value = 100
             Else
-                frmMain.FMain.UpdateLog(ModsName(selectechk) + " - Doesn't Have a Data Directory, Checking For Mod Options...")
+                frmMain.FMain.UpdateLog(ModsName(ModIndex) + " - Doesn't Have a Data Directory, Checking For Mod Options...")
                 ' With no Data folder, the option's files are the only thing removed. If there are
                 ' no options either, nothing more runs: the mod stays marked inactive and the
                 ' lists and CurrModPath are not reset.
@@ -290,41 +289,41 @@ Partial Public Class clsCore
                     Modfolders.TrimToSize()
                     Modcontents.TrimToSize()
                     frmMain.FMain.UpdateLog("Proceeding to De-activate Mod Option Selected By User....")
-                    maveFo = ModOptFolder(ModsActiveOpt(selectechk))
-                    Console.WriteLine(ModsActiveOpt(selectechk).ToString)
-                    ModsActiveOpt(selectechk) = -1
-                    If maveFo <> "N/A" Then
-                        If Directory.Exists(CurrModPath & maveFo & "Data") Then
-                            Modfolders.Add(CurrModPath & maveFo & "Data")
-                            For Each direct In System.IO.Directory.GetDirectories(CurrModPath & maveFo & "Data\")
+                    curmodopt = ModOptFolder(ModsActiveOpt(ModIndex))
+                    Console.WriteLine(ModsActiveOpt(ModIndex).ToString)
+                    ModsActiveOpt(ModIndex) = -1
+                    If curmodopt <> "N/A" Then
+                        If Directory.Exists(CurrModPath & curmodopt & "Data") Then
+                            Modfolders.Add(CurrModPath & curmodopt & "Data")
+                            For Each direct In System.IO.Directory.GetDirectories(CurrModPath & curmodopt & "Data\")
                                 Modfolders.Add(direct)
                                 frmMain.FMain.UpdateLog(direct.Substring(direct.LastIndexOf("Data")) & " - Directory Found!")
                             Next
                             GetDirectories()
                             frmMain.FMain.prgsBar.PerformStep()
-                            res = Modfolders.GetEnumerator()
-                            While res.MoveNext
-                                System.Console.WriteLine(res.Current)
-                                For Each mavev In System.IO.Directory.GetFiles(res.Current + "\")
-                                    Modcontents.Add(mavev)
-                                    frmMain.FMain.UpdateLog(System.IO.Path.GetFileName(mavev) & " - File Found!")
+                            ListEnum = Modfolders.GetEnumerator()
+                            While ListEnum.MoveNext
+                                System.Console.WriteLine(ListEnum.Current)
+                                For Each modf In System.IO.Directory.GetFiles(ListEnum.Current + "\")
+                                    Modcontents.Add(modf)
+                                    frmMain.FMain.UpdateLog(System.IO.Path.GetFileName(modf) & " - File Found!")
                                 Next
                             End While
                             frmMain.FMain.prgsBar.PerformStep()
-                            com = Modcontents.GetEnumerator()
-                            While com.MoveNext
-                                System.Console.WriteLine(com.Current)
+                            ContentsEnum = Modcontents.GetEnumerator()
+                            While ContentsEnum.MoveNext
+                                System.Console.WriteLine(ContentsEnum.Current)
                             End While
-                            res = Modfolders.GetEnumerator
-                            While res.MoveNext
-                                contents = System.IO.Directory.GetFiles(res.Current + "\").GetEnumerator
-                                maveC = res.Current
+                            ListEnum = Modfolders.GetEnumerator
+                            While ListEnum.MoveNext
+                                contents = System.IO.Directory.GetFiles(ListEnum.Current + "\").GetEnumerator
+                                DeleteFolder = ListEnum.Current
                                 While contents.MoveNext
-                                    System.Console.WriteLine(EAWFullPath & maveC.Substring(maveC.LastIndexOf("Data")) & "\")
-                                    If File.Exists(EAWFullPath & maveC.Substring(maveC.LastIndexOf("Data")) & "\" & System.IO.Path.GetFileName(contents.Current)) Then
+                                    System.Console.WriteLine(EAWFullPath & DeleteFolder.Substring(DeleteFolder.LastIndexOf("Data")) & "\")
+                                    If File.Exists(EAWFullPath & DeleteFolder.Substring(DeleteFolder.LastIndexOf("Data")) & "\" & System.IO.Path.GetFileName(contents.Current)) Then
                                         System.Console.WriteLine("File Exists! DELETE IT!")
-                                        System.IO.File.Delete(EAWFullPath & maveC.Substring(maveC.LastIndexOf("Data")) & "\" & System.IO.Path.GetFileName(contents.Current))
-                                        frmMain.FMain.UpdateLog(EAWFullPath & maveC.Substring(maveC.LastIndexOf("Data")) & "\" & System.IO.Path.GetFileName(contents.Current) & " - File Deleted Sucesfully!")
+                                        System.IO.File.Delete(EAWFullPath & DeleteFolder.Substring(DeleteFolder.LastIndexOf("Data")) & "\" & System.IO.Path.GetFileName(contents.Current))
+                                        frmMain.FMain.UpdateLog(EAWFullPath & DeleteFolder.Substring(DeleteFolder.LastIndexOf("Data")) & "\" & System.IO.Path.GetFileName(contents.Current) & " - File Deleted Sucesfully!")
                                     Else
                                         System.Console.WriteLine("File Dosn't Exist!")
                                     End If
@@ -332,23 +331,23 @@ Partial Public Class clsCore
                                 End While
                             End While
                             If OtherModsActive = False Then
-                                res = Modfolders.GetEnumerator
-                                While res.MoveNext
-                                    restor = System.IO.Directory.GetFiles(res.Current + "\").GetEnumerator
-                                    maveF = res.Current
+                                ListEnum = Modfolders.GetEnumerator
+                                While ListEnum.MoveNext
+                                    restor = System.IO.Directory.GetFiles(ListEnum.Current + "\").GetEnumerator
+                                    RestoreFolder = ListEnum.Current
                                     While restor.MoveNext
-                                        System.Console.WriteLine(EAWFullPath & maveF.Substring(maveF.LastIndexOf("Data")) & "\")
-                                        If File.Exists(EAWFullPath & maveF.Substring(maveF.LastIndexOf("Data")) & "\" & System.IO.Path.GetFileName(restor.Current) & ".eawmm") Then
+                                        System.Console.WriteLine(EAWFullPath & RestoreFolder.Substring(RestoreFolder.LastIndexOf("Data")) & "\")
+                                        If File.Exists(EAWFullPath & RestoreFolder.Substring(RestoreFolder.LastIndexOf("Data")) & "\" & System.IO.Path.GetFileName(restor.Current) & ".eawmm") Then
                                             System.Console.WriteLine("Backup Exists!!")
-                                            Rename(EAWFullPath & maveF.Substring(maveF.LastIndexOf("Data")) & "\" & System.IO.Path.GetFileName(restor.Current) & ".eawmm", EAWFullPath & maveF.Substring(maveF.LastIndexOf("Data")) & "\" & System.IO.Path.GetFileName(restor.Current))
-                                            frmMain.FMain.UpdateLog(EAWFullPath & maveF.Substring(maveF.LastIndexOf("Data")) & "\" & System.IO.Path.GetFileName(restor.Current) & " - Backup Restored!")
+                                            Rename(EAWFullPath & RestoreFolder.Substring(RestoreFolder.LastIndexOf("Data")) & "\" & System.IO.Path.GetFileName(restor.Current) & ".eawmm", EAWFullPath & RestoreFolder.Substring(RestoreFolder.LastIndexOf("Data")) & "\" & System.IO.Path.GetFileName(restor.Current))
+                                            frmMain.FMain.UpdateLog(EAWFullPath & RestoreFolder.Substring(RestoreFolder.LastIndexOf("Data")) & "\" & System.IO.Path.GetFileName(restor.Current) & " - Backup Restored!")
                                         Else
                                             System.Console.WriteLine("No Backup Exists!!")
                                         End If
                                     End While
                                 End While
                             End If
-                            frmMain.FMain.UpdateLog(ModsName(selectechk) + " - Sucessfully De-activated!")
+                            frmMain.FMain.UpdateLog(ModsName(ModIndex) + " - Sucessfully De-activated!")
                             modfiles.Clear()
                             Modfolders.Clear()
                             Modcontents.Clear()
@@ -377,7 +376,7 @@ Partial Public Class clsCore
                             ModOpts.TrimToSize()
                             ModOptFolder.TrimToSize()
                             CurrModPath = ""
-                            ModsActive(selectechk) = True
+                            ModsActive(ModIndex) = True
                             frmMain.FMain.prgsBar.Value = 0
                             Exit Sub
                         End If
@@ -397,7 +396,7 @@ Partial Public Class clsCore
                         ModOpts.TrimToSize()
                         ModOptFolder.TrimToSize()
                         CurrModPath = ""
-                        ModsActive(selectechk) = True
+                        ModsActive(ModIndex) = True
                         frmMain.FMain.prgsBar.Value = 0
                         Exit Sub
                     End If

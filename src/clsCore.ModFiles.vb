@@ -7,7 +7,7 @@ Partial Public Class clsCore
     Sub ModCheck()
         ' Every saved mod is checked against disk first; a missing file only marks the entry, and
         ' all marked entries are removed after the loop.
-        Dim M As New ArrayList
+        Dim MissingMods As New ArrayList
         For Each F In ModsFileName
             System.Console.WriteLine(F)
             ' "N/A" in ModsCata means the mod sits in the mods folder itself, not in a category.
@@ -18,7 +18,7 @@ Partial Public Class clsCore
                     System.Console.WriteLine(".mod still exists!")
                     ModCheck2(F, "none")
                 Else
-                    M.Add(F)
+                    MissingMods.Add(F)
                 End If
             Else
                 If ModsinSubCata(ModsFileName.IndexOf(F)) = "N/A" Then
@@ -32,7 +32,7 @@ Partial Public Class clsCore
                         System.Console.WriteLine(".mod still exists!")
                         ModCheck2(F, CataFolders(CataNames.IndexOf(ModsCata(ModsFileName.IndexOf(F)))))
                     Else
-                        M.Add(F)
+                        MissingMods.Add(F)
                     End If
                 Else
                     If File.Exists(appDir + "\mods" + CataFolders(CataNames.IndexOf(ModsCata(ModsFileName.IndexOf(F)))) + CataFolders(CataNames.IndexOf(ModsinSubCata(ModsFileName.IndexOf(F)))) + F) Then
@@ -40,7 +40,7 @@ Partial Public Class clsCore
                         ' ModCheck2 puts the category folder in front of the sub-category folder.
                         ModCheck2(F, CataFolders(CataNames.IndexOf(ModsinSubCata(ModsFileName.IndexOf(F)))))
                     Else
-                        M.Add(F)
+                        MissingMods.Add(F)
                     End If
                 End If
 
@@ -51,7 +51,7 @@ Partial Public Class clsCore
         ' it makes the enumerator throw.
         Dim RemoveThem As Double
         System.Console.WriteLine("Delete This:")
-        For Each F In M
+        For Each F In MissingMods
             System.Console.WriteLine(F)
             ' The index is looked up again for each file because every RemoveAt shifts the later
             ' positions down by one.

@@ -17,8 +17,6 @@ Partial Public Class clsCore
     Public Shared CurrModDepend As String
     Public Shared DemoUseable, RetailUseable As Boolean
     Dim regkey As RegistryKey
-    Dim tmpStr As String
-    Dim tmpBool As Boolean
     Public Shared checkme As New LSI.ErrorHandler 'Initialize error handling library
     Dim modfiles As New ArrayList
     Dim Modfolders, Modcontents As New ArrayList 'Stores mod information given to the program at launch
@@ -85,76 +83,48 @@ Partial Public Class clsCore
 
             frmMain.FMain.UpdateLog("eawmm.cfg Does not exist! Created new eawmm.cfg!")      'Write to the log
 
-            tmpStr = "Bluegate Studios"
-            CataNames.Add(tmpStr)
-            tmpStr = "\LSI_CAT\"
-            CataFolders.Add(tmpStr)
-            tmpBool = True
-            CataHardcoded.Add(tmpBool)
-            CataNotDelete.Add(tmpBool)
-            tmpStr = "N/A"
-            CataIsSubCata.Add(tmpStr)
-            CataSubDepend.Add(tmpStr)
+            CataNames.Add("Bluegate Studios")
+            CataFolders.Add("\LSI_CAT\")
+            CataHardcoded.Add(True)
+            CataNotDelete.Add(True)
+            CataIsSubCata.Add("N/A")
+            CataSubDepend.Add("N/A")
 
-            tmpStr = "Demo Mods"
-            CataNames.Add(tmpStr)
-            tmpStr = "\DEMO_CAT\"
-            CataFolders.Add(tmpStr)
-            tmpBool = True
-            CataHardcoded.Add(tmpBool)
-            CataNotDelete.Add(tmpBool)
-            tmpStr = "N/A"
-            CataIsSubCata.Add(tmpStr)
-            CataSubDepend.Add(tmpStr)
+            CataNames.Add("Demo Mods")
+            CataFolders.Add("\DEMO_CAT\")
+            CataHardcoded.Add(True)
+            CataNotDelete.Add(True)
+            CataIsSubCata.Add("N/A")
+            CataSubDepend.Add("N/A")
 
-            tmpStr = "Total Conversions"
-            CataNames.Add(tmpStr)
-            tmpStr = "\TCs_CAT\"
-            CataFolders.Add(tmpStr)
-            tmpBool = False
-            CataHardcoded.Add(tmpBool)
-            tmpBool = True
-            CataNotDelete.Add(tmpBool)
-            tmpStr = "N/A"
-            CataIsSubCata.Add(tmpStr)
-            CataSubDepend.Add(tmpStr)
+            CataNames.Add("Total Conversions")
+            CataFolders.Add("\TCs_CAT\")
+            CataHardcoded.Add(False)
+            CataNotDelete.Add(True)
+            CataIsSubCata.Add("N/A")
+            CataSubDepend.Add("N/A")
 
 
-            tmpStr = "Other"
-            CataNames.Add(tmpStr)
-            tmpStr = "\OTHER_CAT\"
-            CataFolders.Add(tmpStr)
-            tmpBool = False
-            CataHardcoded.Add(tmpBool)
-            tmpBool = True
-            CataNotDelete.Add(tmpBool)
-            tmpStr = "N/A"
-            CataIsSubCata.Add(tmpStr)
-            CataSubDepend.Add(tmpStr)
+            CataNames.Add("Other")
+            CataFolders.Add("\OTHER_CAT\")
+            CataHardcoded.Add(False)
+            CataNotDelete.Add(True)
+            CataIsSubCata.Add("N/A")
+            CataSubDepend.Add("N/A")
 
-            tmpStr = "Minor Mods"
-            CataNames.Add(tmpStr)
-            tmpStr = "\MINORM_CAT\"
-            CataFolders.Add(tmpStr)
-            tmpBool = False
-            CataHardcoded.Add(tmpBool)
-            tmpBool = True
-            CataNotDelete.Add(tmpBool)
-            tmpStr = "N/A"
-            CataIsSubCata.Add(tmpStr)
-            CataSubDepend.Add(tmpStr)
+            CataNames.Add("Minor Mods")
+            CataFolders.Add("\MINORM_CAT\")
+            CataHardcoded.Add(False)
+            CataNotDelete.Add(True)
+            CataIsSubCata.Add("N/A")
+            CataSubDepend.Add("N/A")
 
-            tmpStr = "Major Mods"
-            CataNames.Add(tmpStr)
-            tmpStr = "\MAJORM_CAT\"
-            CataFolders.Add(tmpStr)
-            tmpBool = False
-            CataHardcoded.Add(tmpBool)
-            tmpBool = True
-            CataNotDelete.Add(tmpBool)
-            tmpStr = "N/A"
-            CataIsSubCata.Add(tmpStr)
-            CataSubDepend.Add(tmpStr)
+            CataNames.Add("Major Mods")
+            CataFolders.Add("\MAJORM_CAT\")
+            CataHardcoded.Add(False)
+            CataNotDelete.Add(True)
+            CataIsSubCata.Add("N/A")
+            CataSubDepend.Add("N/A")
 
             AppVer = "1.0B"
             SaveLog = False
@@ -324,29 +294,19 @@ Partial Public Class clsCore
                 End Select
                 frmMain.FMain.UpdateLog("eawmm.cfg is out of date! Updated to newest mod manager version and information loaded!") 'write to log
 
-                tmpStr = "Minor Mods"
-                CataNames.Add(tmpStr)
-                tmpStr = "\MINORM_CAT\"
-                CataFolders.Add(tmpStr)
-                tmpBool = False
-                CataHardcoded.Add(tmpBool)
-                tmpBool = True
-                CataNotDelete.Add(tmpBool)
-                tmpStr = "N/A"
-                CataIsSubCata.Add(tmpStr)
-                CataSubDepend.Add(tmpStr)
+                CataNames.Add("Minor Mods")
+                CataFolders.Add("\MINORM_CAT\")
+                CataHardcoded.Add(False)
+                CataNotDelete.Add(True)
+                CataIsSubCata.Add("N/A")
+                CataSubDepend.Add("N/A")
 
-                tmpStr = "Major Mods"
-                CataNames.Add(tmpStr)
-                tmpStr = "\MAJORM_CAT\"
-                CataFolders.Add(tmpStr)
-                tmpBool = False
-                CataHardcoded.Add(tmpBool)
-                tmpBool = True
-                CataNotDelete.Add(tmpBool)
-                tmpStr = "N/A"
-                CataIsSubCata.Add(tmpStr)
-                CataSubDepend.Add(tmpStr)
+                CataNames.Add("Major Mods")
+                CataFolders.Add("\MAJORM_CAT\")
+                CataHardcoded.Add(False)
+                CataNotDelete.Add(True)
+                CataIsSubCata.Add("N/A")
+                CataSubDepend.Add("N/A")
                 AppVer = "1.0B"
                 RetailUseable = False
                 DemoUseable = True
@@ -403,12 +363,12 @@ Partial Public Class clsCore
     End Sub
 
     Sub ModsSetup()   'upodates mods catalogs with any new mods
-        Dim iii As Boolean
+        Dim InSubCata As Boolean
         Dim tmpfi As FileInfo
         Dim modPath As String
-        Dim modnot = New ArrayList
+        Dim ModsInSub = New ArrayList
         Dim modcount As Double
-        Dim modcountarray As Double
+        Dim CataIndex As Double
         For Each catatname In CataFolders
             modcount = 0
             'NO SUB CAT CODE!
@@ -423,20 +383,20 @@ Partial Public Class clsCore
                     If tmpfi.Extension = ".mod" Then
                         modcount += 1
                         modfiles.Add(tmpfi.Name)
-                        iii = False
-                        modnot.Add(iii)
+                        InSubCata = False
+                        ModsInSub.Add(InSubCata)
                         Console.WriteLine("Is a mod")
                     End If
                 Next
 
             Else
-                modcountarray = CataFolders.IndexOf(catatname)
-                Console.WriteLine(modcountarray)
-                modcountarray = CataNames.IndexOf(CataIsSubCata(modcountarray))
-                Console.WriteLine(modcountarray)
+                CataIndex = CataFolders.IndexOf(catatname)
+                Console.WriteLine(CataIndex)
+                CataIndex = CataNames.IndexOf(CataIsSubCata(CataIndex))
+                Console.WriteLine(CataIndex)
 
 
-                Dim filePaths() As String = Directory.GetFiles(appDir & "\mods" & CataFolders(modcountarray) & catatname)
+                Dim filePaths() As String = Directory.GetFiles(appDir & "\mods" & CataFolders(CataIndex) & catatname)
 
                 For Each modPath In filePaths   'Loop to run through all the subcats
 
@@ -446,8 +406,8 @@ Partial Public Class clsCore
                     If tmpfi.Extension = ".mod" Then
                         modcount += 1
                         modfiles.Add(tmpfi.Name)
-                        iii = True
-                        modnot.Add(iii)
+                        InSubCata = True
+                        ModsInSub.Add(InSubCata)
                         Console.WriteLine("Is a mod")
                     End If
                 Next
@@ -458,7 +418,7 @@ Partial Public Class clsCore
                 If Not ModsFileName.Contains(modfiles(mm)) Then
                     Console.WriteLine(modfiles(mm))
                     ModsFileName.Add(modfiles(mm))
-                    If modnot(mm) = True Then
+                    If ModsInSub(mm) = True Then
                         ModsCata.Add(CataIsSubCata(CataFolders.IndexOf(catatname)))
                         ModsinSubCata.Add(CataNames(CataFolders.IndexOf(catatname)))
                     Else
@@ -479,7 +439,7 @@ Partial Public Class clsCore
             Next
             modfiles.Clear()
             modfiles.TrimToSize()
-            modnot.Clear()
+            ModsInSub.Clear()
             modcount = 0
         Next
 
@@ -543,14 +503,14 @@ Partial Public Class clsCore
                 Next
 
             Else
-                Dim tmpdbl2 As Double
-                tmpdbl2 = CataFolders.IndexOf(catatname)
-                Console.WriteLine(tmpdbl2)
-                tmpdbl2 = CataNames.IndexOf(CataIsSubCata(tmpdbl2))
-                Console.WriteLine(tmpdbl2)
+                Dim CataIndex As Double
+                CataIndex = CataFolders.IndexOf(catatname)
+                Console.WriteLine(CataIndex)
+                CataIndex = CataNames.IndexOf(CataIsSubCata(CataIndex))
+                Console.WriteLine(CataIndex)
 
 
-                Dim filePaths() As String = Directory.GetFiles(appDir & "\mods" & CataFolders(tmpdbl2) & catatname)
+                Dim filePaths() As String = Directory.GetFiles(appDir & "\mods" & CataFolders(CataIndex) & catatname)
 
                 For Each modPath In filePaths   'Loop to run through all the subcats
 
