@@ -83,17 +83,17 @@ Public Class frmAdd
             ' Mods in the parent category and mods with no category ("N/A") are both offered as
             ' dependencies. Mods whose name is "N/A" are left out.
             If cataEnu.Current = clsCore.CataNames.Item(clsCore.CataNames.IndexOf(SelectedCata)) Then
-                If clsCore.ModsName.Item(CInt(numsel)) = "N/A" Then
+                If clsCore.ModsName.Item(numsel) = "N/A" Then
                     Console.WriteLine("Skipped Mod")
                 Else
-                    cmbDependt.Items.Add(clsCore.ModsName.Item(CInt(numsel)))
+                    cmbDependt.Items.Add(clsCore.ModsName.Item(numsel))
                 End If
             End If
             If cataEnu.Current = "N/A" Then
-                If clsCore.ModsName.Item(CInt(numsel)) = "N/A" Then
+                If clsCore.ModsName.Item(numsel) = "N/A" Then
                     Console.WriteLine("Skipped Mod")
                 Else
-                    cmbDependt.Items.Add(clsCore.ModsName.Item(CInt(numsel)))
+                    cmbDependt.Items.Add(clsCore.ModsName.Item(numsel))
                 End If
             End If
             numsel = numsel + 1
@@ -106,71 +106,61 @@ Public Class frmAdd
     ''' before anything is created. The comparisons match the exact text.
     ''' </summary>
     Private Sub btnAdd_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnAdd.Click
-        Dim ErrMSG As String
-        'Delcare errmessage string
         Dim enu As System.Collections.IEnumerator
         enu = clsCore.CataNames.GetEnumerator()
         While (enu.MoveNext())
             If txtName.Text = enu.Current Then
-                ErrMSG = "Entry Entered Is Not Vaild"
                 frmMain.FMain.UpdateLog("!!!ERROR!!! - New Catagory/Sub-Catagory Not Vaild! - See Error Window!")
-                clsCore.checkme.Errorhandle(ErrMSG, 65, 2, True)
+                clsCore.checkme.Errorhandle("Entry Entered Is Not Vaild", 65, 2, True)
                 Exit Sub
             End If
         End While
         'Check if new cata/subcata name is already being used
         If txtName.Text = "" Or txtName.Text = " " Then
-            ErrMSG = "Entry Entered Is Not Vaild"
             frmMain.FMain.UpdateLog("!!!ERROR!!! - New Catagory/Sub-Catagory Not Vaild! - See Error Window!")
-            clsCore.checkme.Errorhandle(ErrMSG, 65, 8, True)
+            clsCore.checkme.Errorhandle("Entry Entered Is Not Vaild", 65, 8, True)
             Exit Sub
         End If
         'Check if the name is empty
         enu = clsCore.CataFolders.GetEnumerator()
         While (enu.MoveNext())
             If txtDir.Text = enu.Current Then
-                ErrMSG = "Entry Entered Is Not Vaild"
                 frmMain.FMain.UpdateLog("!!!ERROR!!! - New Catagory/Sub-Catagory Not Vaild! - See Error Window!")
-                clsCore.checkme.Errorhandle(ErrMSG, 65, 3, True)
+                clsCore.checkme.Errorhandle("Entry Entered Is Not Vaild", 65, 3, True)
                 Exit Sub
             End If
         End While
         'Check if new cata/subcata directory is already being used
         If txtDir.Text = "" Or txtDir.Text = " " Then
-            ErrMSG = "Entry Entered Is Not Vaild"
             frmMain.FMain.UpdateLog("!!!ERROR!!! - New Catagory/Sub-Catagory Not Vaild! - See Error Window!")
-            clsCore.checkme.Errorhandle(ErrMSG, 65, 9, True)
+            clsCore.checkme.Errorhandle("Entry Entered Is Not Vaild", 65, 9, True)
             Exit Sub
         End If
         'Check if the directory is empty
         If IsSubCata = True Then
             If txtDir.Text.StartsWith("\") Then
-                ErrMSG = "Entry Entered Is Not Vaild"
                 frmMain.FMain.UpdateLog("!!!ERROR!!! - New Catagory/Sub-Catagory Not Vaild! - See Error Window!")
-                clsCore.checkme.Errorhandle(ErrMSG, 65, 4, True)
+                clsCore.checkme.Errorhandle("Entry Entered Is Not Vaild", 65, 4, True)
                 Exit Sub
             End If
             If txtDir.Text.EndsWith("\") Then
             Else
-                ErrMSG = "Entry Entered Is Not Vaild"
                 frmMain.FMain.UpdateLog("!!!ERROR!!! - New Catagory/Sub-Catagory Not Vaild! - See Error Window!")
-                clsCore.checkme.Errorhandle(ErrMSG, 65, 5, True)
+                clsCore.checkme.Errorhandle("Entry Entered Is Not Vaild", 65, 5, True)
                 Exit Sub
             End If
         Else
             ' A category folder must look like \DIR\.
             If txtDir.Text.StartsWith("\") Then
             Else
-                ErrMSG = "Entry Entered Is Not Vaild"
                 frmMain.FMain.UpdateLog("!!!ERROR!!! - New Catagory/Sub-Catagory Not Vaild! - See Error Window!")
-                clsCore.checkme.Errorhandle(ErrMSG, 65, 6, True)
+                clsCore.checkme.Errorhandle("Entry Entered Is Not Vaild", 65, 6, True)
                 Exit Sub
             End If
             If txtDir.Text.EndsWith("\") Then
             Else
-                ErrMSG = "Entry Entered Is Not Vaild"
                 frmMain.FMain.UpdateLog("!!!ERROR!!! - New Catagory/Sub-Catagory Not Vaild! - See Error Window!")
-                clsCore.checkme.Errorhandle(ErrMSG, 65, 5, True)
+                clsCore.checkme.Errorhandle("Entry Entered Is Not Vaild", 65, 5, True)
                 Exit Sub
             End If
         End If
@@ -179,9 +169,8 @@ Public Class frmAdd
             ' The list is DropDownList, so its Text is normally one of its items.
             If cmbDependt.Items.Contains(cmbDependt.Text) Then
             Else
-                ErrMSG = "Entry Entered Is Not Vaild"
                 frmMain.FMain.UpdateLog("!!!ERROR!!! - New Catagory/Sub-Catagory Not Vaild! - See Error Window!")
-                clsCore.checkme.Errorhandle(ErrMSG, 65, 7, True)
+                clsCore.checkme.Errorhandle("Entry Entered Is Not Vaild", 65, 7, True)
                 Exit Sub
             End If
         End If

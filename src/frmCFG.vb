@@ -4,7 +4,6 @@ Public Class frmCFG
     Inherits System.Windows.Forms.Form
     'variables
     Dim regkey As RegistryKey
-    Dim tmpstr As String
 
 #Region "Site code"
 

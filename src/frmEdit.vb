@@ -50,49 +50,49 @@ Partial Public Class frmEdit
         End If
         txtName.Text = clsCore.CataNames(i)
         txtDir.Text = clsCore.CataFolders(i)
-        Dim Goota As IEnumerator
-        Dim CountMe As Double = 0
-        ' ModsCata and ModsName run in parallel. CountMe follows the enumerator so that the same
+        Dim cataEnu As IEnumerator
+        Dim numsel As Double = 0
+        ' ModsCata and ModsName run in parallel. numsel follows the enumerator so that the same
         ' position can be read from ModsName.
-        Goota = clsCore.ModsCata.GetEnumerator
+        cataEnu = clsCore.ModsCata.GetEnumerator
         ' A top-level category offers mods filed under itself; a sub-category offers mods filed
         ' under its parent. Either way, mods with category "N/A" are added too, and mods named
         ' "N/A" are never offered.
         If IsSubCata = False Then
-            While Goota.MoveNext
-                If Goota.Current = clsCore.CataNames(clsCore.CataNames.IndexOf(SelectedCata)) Then
-                    If clsCore.ModsName(CountMe) = "N/A" Then
+            While cataEnu.MoveNext
+                If cataEnu.Current = clsCore.CataNames(clsCore.CataNames.IndexOf(SelectedCata)) Then
+                    If clsCore.ModsName(numsel) = "N/A" Then
                         Console.WriteLine("Skipped Mod")
                     Else
-                        cmbDependt.Items.Add(clsCore.ModsName(CountMe))
+                        cmbDependt.Items.Add(clsCore.ModsName(numsel))
                     End If
                 End If
-                If Goota.Current = "N/A" Then
-                    If clsCore.ModsName(CountMe) = "N/A" Then
+                If cataEnu.Current = "N/A" Then
+                    If clsCore.ModsName(numsel) = "N/A" Then
                         Console.WriteLine("Skipped Mod")
                     Else
-                        cmbDependt.Items.Add(clsCore.ModsName(CountMe))
+                        cmbDependt.Items.Add(clsCore.ModsName(numsel))
                     End If
                 End If
-                CountMe = CountMe + 1
+                numsel = numsel + 1
             End While
         Else
-            While Goota.MoveNext
-                If Goota.Current = clsCore.CataNames(clsCore.CataNames.IndexOf(clsCore.CataIsSubCata(i))) Then
-                    If clsCore.ModsName(CountMe) = "N/A" Then
+            While cataEnu.MoveNext
+                If cataEnu.Current = clsCore.CataNames(clsCore.CataNames.IndexOf(clsCore.CataIsSubCata(i))) Then
+                    If clsCore.ModsName(numsel) = "N/A" Then
                         Console.WriteLine("Skipped Mod")
                     Else
-                        cmbDependt.Items.Add(clsCore.ModsName(CountMe))
+                        cmbDependt.Items.Add(clsCore.ModsName(numsel))
                     End If
                 End If
-                If Goota.Current = "N/A" Then
-                    If clsCore.ModsName(CountMe) = "N/A" Then
+                If cataEnu.Current = "N/A" Then
+                    If clsCore.ModsName(numsel) = "N/A" Then
                         Console.WriteLine("Skipped Mod")
                     Else
-                        cmbDependt.Items.Add(clsCore.ModsName(CountMe))
+                        cmbDependt.Items.Add(clsCore.ModsName(numsel))
                     End If
                 End If
-                CountMe = CountMe + 1
+                numsel = numsel + 1
             End While
         End If
         ' Index 0 is always "None", added first above.
@@ -111,25 +111,22 @@ Partial Public Class frmEdit
 
 
     Private Sub btnAdd_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnAdd.Click
-        Dim Blah As String
-        Dim getcache As IEnumerator
+        Dim enu As IEnumerator
         ' An unchanged name skips the duplicate check, since it would match its own entry.
         If txtName.Text = clsCore.CataNames(clsCore.CataNames.IndexOf(CataName)) Then
         Else
-            getcache = clsCore.CataNames.GetEnumerator
-            While getcache.MoveNext 'is catagorey name allready taken?
-                If txtName.Text = getcache.Current Then
-                    Blah = "Entry Entered Is Not Vaild"
+            enu = clsCore.CataNames.GetEnumerator
+            While enu.MoveNext 'is catagorey name allready taken?
+                If txtName.Text = enu.Current Then
                     frmMain.FMain.UpdateLog("!!!ERROR!!! - Changes Made To Catagory/Sub-Catagory Not Vaild! - See Error Window!")
-                    clsCore.checkme.Errorhandle(Blah, 65, 2, True)
+                    clsCore.checkme.Errorhandle("Entry Entered Is Not Vaild", 65, 2, True)
                     Exit Sub
                 End If
             End While
             ' Only an empty name or a single space counts as blank; "  " passes.
             If txtName.Text = "" Or txtName.Text = " " Then
-                Blah = "Entry Entered Is Not Vaild"
                 frmMain.FMain.UpdateLog("!!!ERROR!!! - Changes Made To Catagory/Sub-Catagory Not Vaild! - See Error Window!")
-                clsCore.checkme.Errorhandle(Blah, 65, 8, True)
+                clsCore.checkme.Errorhandle("Entry Entered Is Not Vaild", 65, 8, True)
                 Exit Sub
             End If
         End If
@@ -138,35 +135,31 @@ Partial Public Class frmEdit
         ' format.
         If txtDir.Text = clsCore.CataFolders(clsCore.CataNames.IndexOf(CataName)) Then
         Else
-            getcache = clsCore.CataFolders.GetEnumerator
-            While getcache.MoveNext
-                If txtDir.Text = getcache.Current Then
-                    Blah = "Entry Entered Is Not Vaild"
+            enu = clsCore.CataFolders.GetEnumerator
+            While enu.MoveNext
+                If txtDir.Text = enu.Current Then
                     frmMain.FMain.UpdateLog("!!!ERROR!!! - Changes Made To Catagory/Sub-Catagory Not Vaild! - See Error Window!")
-                    clsCore.checkme.Errorhandle(Blah, 65, 3, True)
+                    clsCore.checkme.Errorhandle("Entry Entered Is Not Vaild", 65, 3, True)
                     Exit Sub
                 End If
             End While
             If txtDir.Text = "" Or txtDir.Text = " " Then
-                Blah = "Entry Entered Is Not Vaild"
                 frmMain.FMain.UpdateLog("!!!ERROR!!! - Changes Made To Catagory/Sub-Catagory Not Vaild! - See Error Window!")
-                clsCore.checkme.Errorhandle(Blah, 65, 9, True)
+                clsCore.checkme.Errorhandle("Entry Entered Is Not Vaild", 65, 9, True)
                 Exit Sub
             End If
             ' A sub-category folder must look like "DIR\": no leading backslash and one trailing.
             ' A top-level folder must look like "\DIR\".
             If IsSubCata = True Then 'is sub catagory
                 If txtDir.Text.StartsWith("\") = True Then
-                    Blah = "Entry Entered Is Not Vaild"
                     frmMain.FMain.UpdateLog("!!!ERROR!!! - Changes Made To Catagory/Sub-Catagory Not Vaild! - See Error Window!")
-                    clsCore.checkme.Errorhandle(Blah, 65, 4, True)
+                    clsCore.checkme.Errorhandle("Entry Entered Is Not Vaild", 65, 4, True)
                     Exit Sub
                 Else
                     If txtDir.Text.EndsWith("\") = True Then
                     Else
-                        Blah = "Entry Entered Is Not Vaild"
                         frmMain.FMain.UpdateLog("!!!ERROR!!! - Changes Made To Catagory/Sub-Catagory Not Vaild! - See Error Window!")
-                        clsCore.checkme.Errorhandle(Blah, 65, 5, True)
+                        clsCore.checkme.Errorhandle("Entry Entered Is Not Vaild", 65, 5, True)
                         Exit Sub
                     End If
                 End If
@@ -174,15 +167,13 @@ Partial Public Class frmEdit
                 If txtDir.Text.StartsWith("\") = True Then
                     If txtDir.Text.EndsWith("\") = True Then
                     Else
-                        Blah = "Entry Entered Is Not Vaild"
                         frmMain.FMain.UpdateLog("!!!ERROR!!! - Changes Made To Catagory/Sub-Catagory Not Vaild! - See Error Window!")
-                        clsCore.checkme.Errorhandle(Blah, 65, 5, True)
+                        clsCore.checkme.Errorhandle("Entry Entered Is Not Vaild", 65, 5, True)
                         Exit Sub
                     End If
                 Else
-                    Blah = "Entry Entered Is Not Vaild"
                     frmMain.FMain.UpdateLog("!!!ERROR!!! - Changes Made To Catagory/Sub-Catagory Not Vaild! - See Error Window!")
-                    clsCore.checkme.Errorhandle(Blah, 65, 6, True)
+                    clsCore.checkme.Errorhandle("Entry Entered Is Not Vaild", 65, 6, True)
                     Exit Sub
                 End If
 
@@ -193,8 +184,7 @@ Partial Public Class frmEdit
             ' selected.
             If cmbDependt.Items.Contains(cmbDependt.Text) = True Then
             Else
-                Blah = "Entry Entered Is Not Vaild"
-                clsCore.checkme.Errorhandle(Blah, 65, 7, True)
+                clsCore.checkme.Errorhandle("Entry Entered Is Not Vaild", 65, 7, True)
                 Exit Sub
             End If
         End If
