@@ -94,7 +94,7 @@ DirectExist:
         ' Leaves without touching ModsActive or the work lists, and progress is not reset.
         If Directory.Exists(CurrModPath) = False Then
             frmMain.FMain.UpdateLog("!!!ERROR!!! - Activaing Mod Failed! Mod Directory Not Found! - See Error Window!")
-            checkme.Errorhandle("Path Does Not Exist", 65, 16, True)
+            ErrHandler.Errorhandle("Path Does Not Exist", 65, 16, True)
             GoTo FinAct
         End If
         Console.WriteLine(CurrModPath)

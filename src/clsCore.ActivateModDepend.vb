@@ -101,7 +101,7 @@ Partial Public Class clsCore
         End If
         If System.IO.Directory.Exists(ModPath) = False Then
             frmMain.FMain.UpdateLog("!!!ERROR!!! - Activaing Mod Sub-Dependent Failed! Mod Directory Not Found! - See Error Window!")
-            checkme.Errorhandle("Path Does Not Exist", 65, 16, True)
+            ErrHandler.Errorhandle("Path Does Not Exist", 65, 16, True)
             Exit Sub
         Else
             Console.WriteLine(ModPath)

@@ -58,7 +58,7 @@ Partial Public Class clsCore
         ' Returning here leaves ModsActive unchanged, so the mod is still recorded as active.
         If Not System.IO.Directory.Exists(CurrModPath) Then
             frmMain.FMain.UpdateLog("!!!ERROR!!! - Activaing Mod Failed! Mod Directory Not Found! - See Error Window!")
-            checkme.Errorhandle("Path Does Not Exist", 65, 16, True)
+            ErrHandler.Errorhandle("Path Does Not Exist", 65, 16, True)
             Exit Sub
         Else
             If ModsEAWVer(ModIndex) = "DEMO" Then

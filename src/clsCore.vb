@@ -17,7 +17,7 @@ Partial Public Class clsCore
     Public Shared CurrModDepend As String
     Public Shared DemoUseable, RetailUseable As Boolean
     Dim regkey As RegistryKey
-    Public Shared checkme As New LSI.ErrorHandler 'Initialize error handling library
+    Public Shared ErrHandler As New LSI.ErrorHandler 'Initialize error handling library
     Dim modfiles As New ArrayList
     Dim Modfolders, Modcontents As New ArrayList 'Stores mod information given to the program at launch
     Dim EAWFullPath As String 'Holds the full path to eaw
@@ -144,7 +144,7 @@ Partial Public Class clsCore
                     EAWDPath = regkey.GetValue("ExePath") 'Get eawd path
                 Catch exx As Exception
                     frmMain.FMain.UpdateLog("!!!ERROR!!! - Retriving Empire At War Registrey Information - See Error Window!")
-                    checkme.Errorhandle(exx.Message, 65, 0, False)               'Use error handlign library to display error and why
+                    ErrHandler.Errorhandle(exx.Message, 65, 0, False)               'Use error handlign library to display error and why
                     Console.WriteLine(exx.Message)
                     fs.Close()
                     File.Delete("eawmm.cfg")

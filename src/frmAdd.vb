@@ -111,14 +111,14 @@ Public Class frmAdd
         While (enu.MoveNext())
             If txtName.Text = enu.Current Then
                 frmMain.FMain.UpdateLog("!!!ERROR!!! - New Catagory/Sub-Catagory Not Vaild! - See Error Window!")
-                clsCore.checkme.Errorhandle("Entry Entered Is Not Vaild", 65, 2, True)
+                clsCore.ErrHandler.Errorhandle("Entry Entered Is Not Vaild", 65, 2, True)
                 Exit Sub
             End If
         End While
         'Check if new cata/subcata name is already being used
         If txtName.Text = "" Or txtName.Text = " " Then
             frmMain.FMain.UpdateLog("!!!ERROR!!! - New Catagory/Sub-Catagory Not Vaild! - See Error Window!")
-            clsCore.checkme.Errorhandle("Entry Entered Is Not Vaild", 65, 8, True)
+            clsCore.ErrHandler.Errorhandle("Entry Entered Is Not Vaild", 65, 8, True)
             Exit Sub
         End If
         'Check if the name is empty
@@ -126,27 +126,27 @@ Public Class frmAdd
         While (enu.MoveNext())
             If txtDir.Text = enu.Current Then
                 frmMain.FMain.UpdateLog("!!!ERROR!!! - New Catagory/Sub-Catagory Not Vaild! - See Error Window!")
-                clsCore.checkme.Errorhandle("Entry Entered Is Not Vaild", 65, 3, True)
+                clsCore.ErrHandler.Errorhandle("Entry Entered Is Not Vaild", 65, 3, True)
                 Exit Sub
             End If
         End While
         'Check if new cata/subcata directory is already being used
         If txtDir.Text = "" Or txtDir.Text = " " Then
             frmMain.FMain.UpdateLog("!!!ERROR!!! - New Catagory/Sub-Catagory Not Vaild! - See Error Window!")
-            clsCore.checkme.Errorhandle("Entry Entered Is Not Vaild", 65, 9, True)
+            clsCore.ErrHandler.Errorhandle("Entry Entered Is Not Vaild", 65, 9, True)
             Exit Sub
         End If
         'Check if the directory is empty
         If IsSubCata = True Then
             If txtDir.Text.StartsWith("\") Then
                 frmMain.FMain.UpdateLog("!!!ERROR!!! - New Catagory/Sub-Catagory Not Vaild! - See Error Window!")
-                clsCore.checkme.Errorhandle("Entry Entered Is Not Vaild", 65, 4, True)
+                clsCore.ErrHandler.Errorhandle("Entry Entered Is Not Vaild", 65, 4, True)
                 Exit Sub
             End If
             If txtDir.Text.EndsWith("\") Then
             Else
                 frmMain.FMain.UpdateLog("!!!ERROR!!! - New Catagory/Sub-Catagory Not Vaild! - See Error Window!")
-                clsCore.checkme.Errorhandle("Entry Entered Is Not Vaild", 65, 5, True)
+                clsCore.ErrHandler.Errorhandle("Entry Entered Is Not Vaild", 65, 5, True)
                 Exit Sub
             End If
         Else
@@ -154,13 +154,13 @@ Public Class frmAdd
             If txtDir.Text.StartsWith("\") Then
             Else
                 frmMain.FMain.UpdateLog("!!!ERROR!!! - New Catagory/Sub-Catagory Not Vaild! - See Error Window!")
-                clsCore.checkme.Errorhandle("Entry Entered Is Not Vaild", 65, 6, True)
+                clsCore.ErrHandler.Errorhandle("Entry Entered Is Not Vaild", 65, 6, True)
                 Exit Sub
             End If
             If txtDir.Text.EndsWith("\") Then
             Else
                 frmMain.FMain.UpdateLog("!!!ERROR!!! - New Catagory/Sub-Catagory Not Vaild! - See Error Window!")
-                clsCore.checkme.Errorhandle("Entry Entered Is Not Vaild", 65, 5, True)
+                clsCore.ErrHandler.Errorhandle("Entry Entered Is Not Vaild", 65, 5, True)
                 Exit Sub
             End If
         End If
@@ -170,7 +170,7 @@ Public Class frmAdd
             If cmbDependt.Items.Contains(cmbDependt.Text) Then
             Else
                 frmMain.FMain.UpdateLog("!!!ERROR!!! - New Catagory/Sub-Catagory Not Vaild! - See Error Window!")
-                clsCore.checkme.Errorhandle("Entry Entered Is Not Vaild", 65, 7, True)
+                clsCore.ErrHandler.Errorhandle("Entry Entered Is Not Vaild", 65, 7, True)
                 Exit Sub
             End If
         End If

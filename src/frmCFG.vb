@@ -27,7 +27,7 @@ Public Class frmCFG
                     clsCore.EAWDPath = regkey.GetValue("ExePath")
                 Catch ex As Exception
                     frmMain.FMain.UpdateLog("!!!ERROR!!! - Retriving Empire At War Registrey Information - See Error Window!")
-                    clsCore.checkme.Errorhandle(ex.Message, 65, 17, False)
+                    clsCore.ErrHandler.Errorhandle(ex.Message, 65, 17, False)
                     Console.WriteLine(ex.Message)
                     file_DemoPath.InitialDirectory = clsCore.appDir
                     file_DemoPath.ShowDialog()
@@ -128,7 +128,7 @@ Public Class frmCFG
                     clsCore.EAWPath = regkey.GetValue("ExePath")
                 Catch ex As Exception
                     frmMain.FMain.UpdateLog("!!!ERROR!!! - Retriving Empire At War Registrey Information - See Error Window!")
-                    clsCore.checkme.Errorhandle(ex.Message, 65, 18, False)
+                    clsCore.ErrHandler.Errorhandle(ex.Message, 65, 18, False)
                     Console.WriteLine(ex.Message)
                     file_FullPath.InitialDirectory = clsCore.appDir
                     file_FullPath.ShowDialog()

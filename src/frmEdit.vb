@@ -119,14 +119,14 @@ Partial Public Class frmEdit
             While enu.MoveNext 'is catagorey name allready taken?
                 If txtName.Text = enu.Current Then
                     frmMain.FMain.UpdateLog("!!!ERROR!!! - Changes Made To Catagory/Sub-Catagory Not Vaild! - See Error Window!")
-                    clsCore.checkme.Errorhandle("Entry Entered Is Not Vaild", 65, 2, True)
+                    clsCore.ErrHandler.Errorhandle("Entry Entered Is Not Vaild", 65, 2, True)
                     Exit Sub
                 End If
             End While
             ' Only an empty name or a single space counts as blank; "  " passes.
             If txtName.Text = "" Or txtName.Text = " " Then
                 frmMain.FMain.UpdateLog("!!!ERROR!!! - Changes Made To Catagory/Sub-Catagory Not Vaild! - See Error Window!")
-                clsCore.checkme.Errorhandle("Entry Entered Is Not Vaild", 65, 8, True)
+                clsCore.ErrHandler.Errorhandle("Entry Entered Is Not Vaild", 65, 8, True)
                 Exit Sub
             End If
         End If
@@ -139,13 +139,13 @@ Partial Public Class frmEdit
             While enu.MoveNext
                 If txtDir.Text = enu.Current Then
                     frmMain.FMain.UpdateLog("!!!ERROR!!! - Changes Made To Catagory/Sub-Catagory Not Vaild! - See Error Window!")
-                    clsCore.checkme.Errorhandle("Entry Entered Is Not Vaild", 65, 3, True)
+                    clsCore.ErrHandler.Errorhandle("Entry Entered Is Not Vaild", 65, 3, True)
                     Exit Sub
                 End If
             End While
             If txtDir.Text = "" Or txtDir.Text = " " Then
                 frmMain.FMain.UpdateLog("!!!ERROR!!! - Changes Made To Catagory/Sub-Catagory Not Vaild! - See Error Window!")
-                clsCore.checkme.Errorhandle("Entry Entered Is Not Vaild", 65, 9, True)
+                clsCore.ErrHandler.Errorhandle("Entry Entered Is Not Vaild", 65, 9, True)
                 Exit Sub
             End If
             ' A sub-category folder must look like "DIR\": no leading backslash and one trailing.
@@ -153,13 +153,13 @@ Partial Public Class frmEdit
             If IsSubCata = True Then 'is sub catagory
                 If txtDir.Text.StartsWith("\") = True Then
                     frmMain.FMain.UpdateLog("!!!ERROR!!! - Changes Made To Catagory/Sub-Catagory Not Vaild! - See Error Window!")
-                    clsCore.checkme.Errorhandle("Entry Entered Is Not Vaild", 65, 4, True)
+                    clsCore.ErrHandler.Errorhandle("Entry Entered Is Not Vaild", 65, 4, True)
                     Exit Sub
                 Else
                     If txtDir.Text.EndsWith("\") = True Then
                     Else
                         frmMain.FMain.UpdateLog("!!!ERROR!!! - Changes Made To Catagory/Sub-Catagory Not Vaild! - See Error Window!")
-                        clsCore.checkme.Errorhandle("Entry Entered Is Not Vaild", 65, 5, True)
+                        clsCore.ErrHandler.Errorhandle("Entry Entered Is Not Vaild", 65, 5, True)
                         Exit Sub
                     End If
                 End If
@@ -168,12 +168,12 @@ Partial Public Class frmEdit
                     If txtDir.Text.EndsWith("\") = True Then
                     Else
                         frmMain.FMain.UpdateLog("!!!ERROR!!! - Changes Made To Catagory/Sub-Catagory Not Vaild! - See Error Window!")
-                        clsCore.checkme.Errorhandle("Entry Entered Is Not Vaild", 65, 5, True)
+                        clsCore.ErrHandler.Errorhandle("Entry Entered Is Not Vaild", 65, 5, True)
                         Exit Sub
                     End If
                 Else
                     frmMain.FMain.UpdateLog("!!!ERROR!!! - Changes Made To Catagory/Sub-Catagory Not Vaild! - See Error Window!")
-                    clsCore.checkme.Errorhandle("Entry Entered Is Not Vaild", 65, 6, True)
+                    clsCore.ErrHandler.Errorhandle("Entry Entered Is Not Vaild", 65, 6, True)
                     Exit Sub
                 End If
 
@@ -184,7 +184,7 @@ Partial Public Class frmEdit
             ' selected.
             If cmbDependt.Items.Contains(cmbDependt.Text) = True Then
             Else
-                clsCore.checkme.Errorhandle("Entry Entered Is Not Vaild", 65, 7, True)
+                clsCore.ErrHandler.Errorhandle("Entry Entered Is Not Vaild", 65, 7, True)
                 Exit Sub
             End If
         End If

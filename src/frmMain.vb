@@ -328,7 +328,6 @@ Public Class frmMain
         Dim modcheck As Boolean
         Dim CataSearch As IEnumerator = CataNames.GetEnumerator()
         Dim ModSearch As IEnumerator = ModsName.GetEnumerator()
-        Dim FinalCheck As Boolean
         Dim CataModNum As Double
 
         ' Matching is by text only, so names must be unique across categories and mods. The mod
@@ -347,9 +346,7 @@ Public Class frmMain
             End If
         Loop
 
-        FinalCheck = modcheck
-
-        If FinalCheck = True Then
+        If modcheck = True Then
             CMI_Add.Enabled = False
             CMI_Edit.Enabled = False
             CMI_Del.Enabled = False
@@ -524,7 +521,7 @@ Public Class frmMain
             Process.Start(appDir & VerHistName)
         Catch ERRORcheck As Exception
             UpdateLog("!!!ERROR!!! - Viewing verhist.txt! - See Error Window!")
-            checkme.Errorhandle(ERRORcheck.Message, 65, 1, False)
+            ErrHandler.Errorhandle(ERRORcheck.Message, 65, 1, False)
         End Try
     End Sub
 
@@ -1880,7 +1877,7 @@ Public Class frmMain
                     EAWid = Shell(EAWDPath, AppWinStyle.MaximizedFocus, False)
                 Catch ERRORcheck As Exception
                     UpdateLog("!!!ERROR!!! - Running Empire At War Failed! - See Error Window!")
-                    checkme.Errorhandle(ERRORcheck.Message, 65, 12, False)
+                    ErrHandler.Errorhandle(ERRORcheck.Message, 65, 12, False)
                     Exit Sub
                 End Try
                 Console.WriteLine(EAWid)
@@ -1898,7 +1895,7 @@ Public Class frmMain
                     EAWid = Shell(EAWPath, AppWinStyle.MaximizedFocus, False)
                 Catch ERRORcheck As Exception
                     UpdateLog("!!!ERROR!!! - Running Empire At War Failed! - See Error Window!")
-                    checkme.Errorhandle(ERRORcheck.Message, 65, 12, False)
+                    ErrHandler.Errorhandle(ERRORcheck.Message, 65, 12, False)
                     Exit Sub
                 End Try
                 Console.WriteLine(EAWid)
@@ -2075,7 +2072,7 @@ Public Class frmMain
             Process.Start(appDir & ManuName)
         Catch ERRORcheck As Exception
             UpdateLog("!!!ERROR!!! - Viewing EAWMM.CHM! - See Error Window!")
-            checkme.Errorhandle(ERRORcheck.Message, 65, 13, False)
+            ErrHandler.Errorhandle(ERRORcheck.Message, 65, 13, False)
         End Try
     End Sub
 
@@ -2088,7 +2085,7 @@ Public Class frmMain
             End If
         Catch ERRORcheck As Exception
             UpdateLog("!!!ERROR!!! - Opening Browser Failed! - See Error Window!")
-            checkme.Errorhandle(ERRORcheck.Message, 65, 14, False)
+            ErrHandler.Errorhandle(ERRORcheck.Message, 65, 14, False)
         End Try
     End Sub
 
@@ -2102,7 +2099,7 @@ Public Class frmMain
             End If
         Catch ERRORcheck As Exception
             UpdateLog("!!!ERROR!!! - Opening Browser Failed! - See Error Window!")
-            checkme.Errorhandle(ERRORcheck.Message, 65, 15, False)
+            ErrHandler.Errorhandle(ERRORcheck.Message, 65, 15, False)
         End Try
     End Sub
 
@@ -2155,7 +2152,7 @@ Public Class frmMain
                 EAWid = Shell(EAWDPath, AppWinStyle.MaximizedFocus, False)
             Catch ERRORcheck As Exception
                 UpdateLog("!!!ERROR!!! - Running Empire At War Failed! - See Error Window!")
-                checkme.Errorhandle(ERRORcheck.Message, 65, 12, False)
+                ErrHandler.Errorhandle(ERRORcheck.Message, 65, 12, False)
                 Exit Sub
             End Try
             Console.WriteLine(EAWid)
@@ -2180,7 +2177,7 @@ Public Class frmMain
                 EAWid = Shell(EAWPath, AppWinStyle.MaximizedFocus, False)
             Catch ERRORcheck As Exception
                 UpdateLog("!!!ERROR!!! - Running Empire At War Failed! - See Error Window!")
-                checkme.Errorhandle(ERRORcheck.Message, 65, 12, False)
+                ErrHandler.Errorhandle(ERRORcheck.Message, 65, 12, False)
                 Exit Sub
             End Try
             Console.WriteLine(EAWid)

@@ -85,15 +85,13 @@ Public Class frmMove
     End Sub
 
     Private Sub btnMove_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnMove.Click
-        Dim errorstr As String
         If issubcata = True Then 'it is a subcata that is bieng moved
             ' Moving a sub-category into the parent it already has is rejected.
             If cmbCatas.Text = clsCore.CataIsSubCata(clsCore.CataNames.IndexOf(SelectedItem)) Then
                 'error!
-                errorstr = "Entry Entered Is Not Vaild"
                 frmMain.FMain.UpdateLog("!!!ERROR!!! - Moving Of Mod/Sub-Catagory is not Vaild! - See Error Window!")
 
-                clsCore.checkme.Errorhandle(errorstr, 65, 10, True)
+                clsCore.ErrHandler.Errorhandle("Entry Entered Is Not Vaild", 65, 10, True)
                 Exit Sub
             End If
         End If
@@ -105,28 +103,25 @@ Public Class frmMove
                 'bad entry if its equal to itself.
                 If cmbCatas.Text = clsCore.ModsCata(clsCore.ModsName.IndexOf(SelectedItem)) Then
                     'error!
-                    errorstr = "Entry Entered Is Not Vaild"
                     frmMain.FMain.UpdateLog("!!!ERROR!!! - Moving Of Mod/Sub-Catagory is not Vaild! - See Error Window!")
 
-                    clsCore.checkme.Errorhandle(errorstr, 65, 10, True)
+                    clsCore.ErrHandler.Errorhandle("Entry Entered Is Not Vaild", 65, 10, True)
                     Exit Sub
                 End If
                 If cmbCatas.Text = "Root" And clsCore.ModsCata(clsCore.ModsName.IndexOf(SelectedItem)) = "N/A" Then
                     'error!
-                    errorstr = "Entry Entered Is Not Vaild"
                     frmMain.FMain.UpdateLog("!!!ERROR!!! - Moving Of Mod/Sub-Catagory is not Vaild! - See Error Window!")
 
-                    clsCore.checkme.Errorhandle(errorstr, 65, 10, True)
+                    clsCore.ErrHandler.Errorhandle("Entry Entered Is Not Vaild", 65, 10, True)
                     Exit Sub
                 End If
             Else
                 'its a mod in a subcata so we check the subcatas only
                 If cmbSubCatas.Text = clsCore.ModsinSubCata(clsCore.ModsName.IndexOf(SelectedItem)) Then
                     'error!
-                    errorstr = "Entry Entered Is Not Vaild"
                     frmMain.FMain.UpdateLog("!!!ERROR!!! - Moving Of Mod/Sub-Catagory is not Vaild! - See Error Window!")
 
-                    clsCore.checkme.Errorhandle(errorstr, 65, 11, True)
+                    clsCore.ErrHandler.Errorhandle("Entry Entered Is Not Vaild", 65, 11, True)
                     Exit Sub
                 End If
             End If
