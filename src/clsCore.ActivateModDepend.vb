@@ -63,10 +63,9 @@ Partial Public Class clsCore
             OtherModsActive = False
         End If
         If OtherModsActive Then
-            Dim ActModAns As DialogResult = MessageBox.Show("The Following mods are currently active:" & ActiveMods & vbCrLf & "Activing this mod could cause the other mods active to not function properly, are you sure you wish to proceede with the activation?", "SW:Empire At War Mod Manager - Mod Activation Confirmation", MessageBoxButtons.YesNo, MessageBoxIcon.Question)
             ' On refusal, nothing has been copied yet. Only the working lists, the option lists,
             ' this mod's active flag and the progress bar are reset.
-            If ActModAns = DialogResult.No Then
+            If MessageBox.Show("The Following mods are currently active:" & ActiveMods & vbCrLf & "Activing this mod could cause the other mods active to not function properly, are you sure you wish to proceede with the activation?", "SW:Empire At War Mod Manager - Mod Activation Confirmation", MessageBoxButtons.YesNo, MessageBoxIcon.Question) = DialogResult.No Then
                 frmMain.FMain.UpdateLog("Sub-Dependent Mod Activation Failed! Aborted by user!")
                 modfiles.Clear()
                 Modfolders.Clear()
@@ -202,17 +201,17 @@ Partial Public Class clsCore
                 End If
                 frmMain.FMain.UpdateLog("Copying Sub-Depedent Mod Files to Empire At War Directory...")
                 MContentsCurrent = Modcontents.GetEnumerator
-                Dim Dirtemper As String
+                Dim CopyFolder As String
                 While MContentsCurrent.MoveNext
-                    Dirtemper = Path.GetDirectoryName(MContentsCurrent.Current)
+                    CopyFolder = Path.GetDirectoryName(MContentsCurrent.Current)
                     ' Overwrite is True, so files left by another active mod are replaced.
                     ' Example: "...\MyMod\Data\Art\a.tga" goes to
                     ' "C:\Games\EAW\GameData\Data\Art\a.tga".
-                    File.Copy(MContentsCurrent.Current, EAWFullPath & Dirtemper.Substring(Dirtemper.LastIndexOf("Data")) & "\" & Path.GetFileName(MContentsCurrent.Current), True)
+                    File.Copy(MContentsCurrent.Current, EAWFullPath & CopyFolder.Substring(CopyFolder.LastIndexOf("Data")) & "\" & Path.GetFileName(MContentsCurrent.Current), True)
                     frmMain.FMain.prgsBar.PerformStep()
-                    Console.WriteLine(EAWFullPath & Dirtemper.Substring(Dirtemper.LastIndexOf("Data")) & "\" & Path.GetFileName(MContentsCurrent.Current))
+                    Console.WriteLine(EAWFullPath & CopyFolder.Substring(CopyFolder.LastIndexOf("Data")) & "\" & Path.GetFileName(MContentsCurrent.Current))
                     Console.WriteLine("File Copied!")
-                    frmMain.FMain.UpdateLog(EAWFullPath & Dirtemper.Substring(Dirtemper.LastIndexOf("Data")) & "\" & Path.GetFileName(MContentsCurrent.Current) & " - Copy Sucessfull!")
+                    frmMain.FMain.UpdateLog(EAWFullPath & CopyFolder.Substring(CopyFolder.LastIndexOf("Data")) & "\" & Path.GetFileName(MContentsCurrent.Current) & " - Copy Sucessfull!")
                 End While
                 ' The option's files are copied after the base Data files, so an option file
                 ' replaces a same-named base file. ModOpts and ModOptFolder are kept here because
@@ -292,14 +291,14 @@ Partial Public Class clsCore
                             End If
                             frmMain.FMain.UpdateLog("Copying Sub-Depedent Mod Files to Empire At War Directory...")
                             MContentsCurrent = Modcontents.GetEnumerator
-                            Dim DirtemperC As String
+                            Dim OptCopyFolder As String
                             While MContentsCurrent.MoveNext
-                                DirtemperC = Path.GetDirectoryName(MContentsCurrent.Current)
-                                File.Copy(MContentsCurrent.Current, EAWFullPath & DirtemperC.Substring(DirtemperC.LastIndexOf("Data")) & "\" & Path.GetFileName(MContentsCurrent.Current), True)
+                                OptCopyFolder = Path.GetDirectoryName(MContentsCurrent.Current)
+                                File.Copy(MContentsCurrent.Current, EAWFullPath & OptCopyFolder.Substring(OptCopyFolder.LastIndexOf("Data")) & "\" & Path.GetFileName(MContentsCurrent.Current), True)
                                 frmMain.FMain.prgsBar.PerformStep()
-                                Console.WriteLine(EAWFullPath & DirtemperC.Substring(DirtemperC.LastIndexOf("Data")) & "\" & Path.GetFileName(MContentsCurrent.Current))
+                                Console.WriteLine(EAWFullPath & OptCopyFolder.Substring(OptCopyFolder.LastIndexOf("Data")) & "\" & Path.GetFileName(MContentsCurrent.Current))
                                 Console.WriteLine("File Copied!")
-                                frmMain.FMain.UpdateLog(EAWFullPath & DirtemperC.Substring(DirtemperC.LastIndexOf("Data")) & "\" & Path.GetFileName(MContentsCurrent.Current) & " - Copy Sucessfull!")
+                                frmMain.FMain.UpdateLog(EAWFullPath & OptCopyFolder.Substring(OptCopyFolder.LastIndexOf("Data")) & "\" & Path.GetFileName(MContentsCurrent.Current) & " - Copy Sucessfull!")
                             End While
                         Else
                             Console.WriteLine("DATA Dosn't Exist 2")
@@ -413,14 +412,14 @@ Partial Public Class clsCore
                             End If
                             frmMain.FMain.UpdateLog("Copying Sub-Dependent Mod Files to Empire At War Directory...")
                             mContentsCurrent = Modcontents.GetEnumerator
-                            Dim Dirtemper As String
+                            Dim CopyFolder As String
                             While mContentsCurrent.MoveNext
-                                Dirtemper = Path.GetDirectoryName(mContentsCurrent.Current)
-                                File.Copy(mContentsCurrent.Current, EAWFullPath & Dirtemper.Substring(Dirtemper.LastIndexOf("Data")) & "\" & Path.GetFileName(mContentsCurrent.Current), True)
+                                CopyFolder = Path.GetDirectoryName(mContentsCurrent.Current)
+                                File.Copy(mContentsCurrent.Current, EAWFullPath & CopyFolder.Substring(CopyFolder.LastIndexOf("Data")) & "\" & Path.GetFileName(mContentsCurrent.Current), True)
                                 frmMain.FMain.prgsBar.PerformStep()
-                                Console.WriteLine(EAWFullPath & Dirtemper.Substring(Dirtemper.LastIndexOf("Data")) & "\" & Path.GetFileName(mContentsCurrent.Current))
+                                Console.WriteLine(EAWFullPath & CopyFolder.Substring(CopyFolder.LastIndexOf("Data")) & "\" & Path.GetFileName(mContentsCurrent.Current))
                                 Console.WriteLine("File Copied!")
-                                frmMain.FMain.UpdateLog(EAWFullPath & Dirtemper.Substring(Dirtemper.LastIndexOf("Data")) & "\" & Path.GetFileName(mContentsCurrent.Current) & " - Copy Sucessfull!")
+                                frmMain.FMain.UpdateLog(EAWFullPath & CopyFolder.Substring(CopyFolder.LastIndexOf("Data")) & "\" & Path.GetFileName(mContentsCurrent.Current) & " - Copy Sucessfull!")
                             End While
                             frmMain.FMain.UpdateLog(ModsName.Item(ModIndex) & " - Sub-Dependent Sucessfully Activated!")
                             modfiles.Clear()

@@ -96,12 +96,11 @@ Partial Public Class clsCore
             System.Console.WriteLine(endLoc.ToString)
             ' If a closing tag is missing, IndexOf gives -1, the length comes out negative, and
             ' Substring throws.
-            Dim modversion As String = WholeFile.Substring(strLoc, endLoc - strLoc)
-            System.Console.WriteLine(modversion)
-            Dim verchk As String = CheckModVersion(modversion)
+            Dim TagValue As String = WholeFile.Substring(strLoc, endLoc - strLoc)
+            System.Console.WriteLine(TagValue)
             ' CheckModVersion returns Nothing for any version it does not list. Then no Case
             ' matches, and the entry is left unchanged with nothing logged.
-            Select Case verchk
+            Select Case CheckModVersion(TagValue)
                 Case "Current"
                     'The Index of the start of the EAWVer
                     strLoc = WholeFile.IndexOf("[EAWVERS]")
@@ -112,9 +111,9 @@ Partial Public Class clsCore
                     endLoc = WholeFile.IndexOf("[/EAWVERS]")
                     endLoc = endLoc - 2
                     System.Console.WriteLine(endLoc.ToString)
-                    modversion = WholeFile.Substring(strLoc, endLoc - strLoc)
-                    System.Console.WriteLine(modversion)
-                    ModsEAWVer(ModsFileName.IndexOf(file)) = modversion
+                    TagValue = WholeFile.Substring(strLoc, endLoc - strLoc)
+                    System.Console.WriteLine(TagValue)
+                    ModsEAWVer(ModsFileName.IndexOf(file)) = TagValue
                     'The Index of the start of the name
                     strLoc = WholeFile.IndexOf("[NAME]")
                     ' The offset is 8 because "[NAME]" is 6 characters plus 2.
@@ -123,9 +122,9 @@ Partial Public Class clsCore
                     endLoc = WholeFile.IndexOf("[/NAME]")
                     endLoc = endLoc - 2
                     System.Console.WriteLine(endLoc.ToString)
-                    modversion = WholeFile.Substring(strLoc, endLoc - strLoc)
-                    System.Console.WriteLine(modversion)
-                    ModsName(ModsFileName.IndexOf(file)) = modversion
+                    TagValue = WholeFile.Substring(strLoc, endLoc - strLoc)
+                    System.Console.WriteLine(TagValue)
+                    ModsName(ModsFileName.IndexOf(file)) = TagValue
                     frmMain.FMain.UpdateLog(file + " file loaded sucessfully!")
                 Case "Old Version"
                     ' Old format files are not read for [EAWVERS]. Their game version is always
@@ -138,9 +137,9 @@ Partial Public Class clsCore
                     endLoc = WholeFile.IndexOf("[/NAME]")
                     endLoc = endLoc - 2
                     System.Console.WriteLine(endLoc.ToString)
-                    modversion = WholeFile.Substring(strLoc, endLoc - strLoc)
-                    System.Console.WriteLine(modversion)
-                    ModsName(ModsFileName.IndexOf(file)) = modversion
+                    TagValue = WholeFile.Substring(strLoc, endLoc - strLoc)
+                    System.Console.WriteLine(TagValue)
+                    ModsName(ModsFileName.IndexOf(file)) = TagValue
                     frmMain.FMain.UpdateLog(file + " file loaded sucessfully!")
                 Case "Out Of Date"
                     ' An out of date mod stays in the lists with its name set to "N/A". It is not
@@ -170,10 +169,9 @@ Partial Public Class clsCore
             Dim endLoc As Double = WholeFile.IndexOf("[/VERSION]")
             endLoc = endLoc - 2
             System.Console.WriteLine(endLoc.ToString)
-            Dim modversion As String = WholeFile.Substring(strLoc, endLoc - strLoc)
-            System.Console.WriteLine(modversion)
-            Dim verchk As String = CheckModVersion(modversion)
-            Select Case verchk
+            Dim TagValue As String = WholeFile.Substring(strLoc, endLoc - strLoc)
+            System.Console.WriteLine(TagValue)
+            Select Case CheckModVersion(TagValue)
                 Case "Current"
                     'The Index of the start of the EAWVer
                     strLoc = WholeFile.IndexOf("[EAWVERS]")
@@ -182,9 +180,9 @@ Partial Public Class clsCore
                     endLoc = WholeFile.IndexOf("[/EAWVERS]")
                     endLoc = endLoc - 2
                     System.Console.WriteLine(endLoc.ToString)
-                    modversion = WholeFile.Substring(strLoc, endLoc - strLoc)
-                    System.Console.WriteLine(modversion)
-                    ModsEAWVer(ModsFileName.IndexOf(file)) = modversion
+                    TagValue = WholeFile.Substring(strLoc, endLoc - strLoc)
+                    System.Console.WriteLine(TagValue)
+                    ModsEAWVer(ModsFileName.IndexOf(file)) = TagValue
                     'The Index of the start of the name
                     strLoc = WholeFile.IndexOf("[NAME]")
                     strLoc = strLoc + 8
@@ -192,9 +190,9 @@ Partial Public Class clsCore
                     endLoc = WholeFile.IndexOf("[/NAME]")
                     endLoc = endLoc - 2
                     System.Console.WriteLine(endLoc.ToString)
-                    modversion = WholeFile.Substring(strLoc, endLoc - strLoc)
-                    System.Console.WriteLine(modversion)
-                    ModsName(ModsFileName.IndexOf(file)) = modversion
+                    TagValue = WholeFile.Substring(strLoc, endLoc - strLoc)
+                    System.Console.WriteLine(TagValue)
+                    ModsName(ModsFileName.IndexOf(file)) = TagValue
                     frmMain.FMain.UpdateLog(file + " file loaded sucessfully!")
                 Case "Old Version"
                     ModsEAWVer(ModsFileName.IndexOf(file)) = "DEMO"
@@ -205,9 +203,9 @@ Partial Public Class clsCore
                     endLoc = WholeFile.IndexOf("[/NAME]")
                     endLoc = endLoc - 2
                     System.Console.WriteLine(endLoc.ToString)
-                    modversion = WholeFile.Substring(strLoc, endLoc - strLoc)
-                    System.Console.WriteLine(modversion)
-                    ModsName(ModsFileName.IndexOf(file)) = modversion
+                    TagValue = WholeFile.Substring(strLoc, endLoc - strLoc)
+                    System.Console.WriteLine(TagValue)
+                    ModsName(ModsFileName.IndexOf(file)) = TagValue
                     frmMain.FMain.UpdateLog(file + " file loaded sucessfully!")
                 Case "Out Of Date"
                     ModsName(ModsFileName.IndexOf(file)) = "N/A"
