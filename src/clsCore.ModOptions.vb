@@ -22,7 +22,7 @@ Partial Public Class clsCore
         ' chunc holds only the text between the section tags. Every offset after the first line is
         ' measured from the start of chunc.
         Dim chunc As String
-        Dim temp As String
+        Dim WholeFile As String
 
         ' A mod whose category is "N/A" sits directly in the mods folder. Other mods resolve their
         ' folder through the category lists in the Else branch. Both branches then parse the file
@@ -40,10 +40,10 @@ Partial Public Class clsCore
             er.BaseStream.Seek(0, SeekOrigin.Begin)
             ' The whole file is read into one string, so the tag searches and all later offsets
             ' are plain string indices.
-            temp = er.ReadToEnd()
+            WholeFile = er.ReadToEnd()
             ' Only the first "[OPTIONS]" is used. The search is case-sensitive, so a tag in other
             ' casing counts as absent.
-            header = temp.IndexOf("[OPTIONS]")
+            header = WholeFile.IndexOf("[OPTIONS]")
             If header <> -1 Then
                 ' ModHasOpts is set before any checking. Every rejection path below sets it back
                 ' to False.
@@ -58,7 +58,7 @@ Partial Public Class clsCore
                 Console.WriteLine(header.ToString)
                 ' The closing tag is also taken at its first occurrence. It is expected to come
                 ' after the opening tag with a CRLF in front of it.
-                cut = temp.IndexOf("[/OPTIONS]")
+                cut = WholeFile.IndexOf("[/OPTIONS]")
                 ' Stepping back two characters drops the CRLF in front of "[/OPTIONS]", so chunc
                 ' ends on the last character of the final folder line. Example: the closing tag at
                 ' index 200 with header at 111 gives cut 198 and a chunc of 87 characters. The
@@ -67,14 +67,14 @@ Partial Public Class clsCore
                 cut = cut - 2
                 ' A missing or too early closing tag, or a first line without its CRLF, rejects the
                 ' section like the other parse failures.
-                If cut < header OrElse Not temp.Substring(header, cut - header).Contains(vbCrLf) Then
+                If cut < header OrElse Not WholeFile.Substring(header, cut - header).Contains(vbCrLf) Then
                     frmMain.FMain.UpdateLog("Mod Options information parasing failed! Mod Options skipped/ignored!")
                     ModHasOpts = False
                     er.Close()
                     efs.Close()
                     Exit Sub
                 End If
-                chunc = temp.Substring(header, cut - header)
+                chunc = WholeFile.Substring(header, cut - header)
                 Console.WriteLine(chunc)
                 ' The first option line must end with a CRLF inside the section. Every +2 step in
                 ' this parser assumes two-character CRLF line breaks, so files with bare LF breaks
@@ -884,27 +884,27 @@ Partial Public Class clsCore
             Dim er As New StreamReader(efs)
 
             er.BaseStream.Seek(0, SeekOrigin.Begin)
-            temp = er.ReadToEnd()
+            WholeFile = er.ReadToEnd()
             ' From here the parsing repeats the uncategorised branch step for step. Any change to
             ' the option format must be made in both copies.
-            header = temp.IndexOf("[OPTIONS]")
+            header = WholeFile.IndexOf("[OPTIONS]")
             If header <> -1 Then
                 ModHasOpts = True
                 ' The 11 skips "[OPTIONS]" and the CRLF after it.
                 header = header + 11
                 Console.WriteLine(header.ToString)
-                cut = temp.IndexOf("[/OPTIONS]")
+                cut = WholeFile.IndexOf("[/OPTIONS]")
                 ' Stepping back two characters drops the CRLF in front of "[/OPTIONS]", so the
                 ' last line in chunc has no trailing CRLF.
                 cut = cut - 2
-                If cut < header OrElse Not temp.Substring(header, cut - header).Contains(vbCrLf) Then
+                If cut < header OrElse Not WholeFile.Substring(header, cut - header).Contains(vbCrLf) Then
                     frmMain.FMain.UpdateLog("Mod Options information parasing failed! Mod Options skipped/ignored!")
                     ModHasOpts = False
                     er.Close()
                     efs.Close()
                     Exit Sub
                 End If
-                chunc = temp.Substring(header, cut - header)
+                chunc = WholeFile.Substring(header, cut - header)
                 Console.WriteLine(chunc)
                 Dim Line As String = chunc.Substring(0, chunc.IndexOf(vbCrLf))
                 Console.WriteLine(Line)
